@@ -1,0 +1,60 @@
+' Builds statistics listings for a date range and store selection by handing the request to a
+' fresh Listados_Estadisticas instance and running that instance's generator method on a new
+' thread. The calling thread shows a wait window and polls the thread, pumping window messages,
+' until it ends. It then opens the report window.
+Partial Public Class Listados_Estadisticas
+
+    Public Sub CrearListadoVentasXSecciones(desde As Date, hasta As Date, List_Completo As Boolean, tiendaSel As String)
+        _reportWorker = New Listados_Estadisticas(_secondaryConnection, _accessConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, Caption, IsSilent)
+        With _reportWorker
+            ._storeSelection = tiendaSel
+            ._fromDate = desde
+            ._toDate = hasta
+            .FullList = List_Completo
+
+            ' All request fields are assigned before Start, so the worker method finds them set
+            ' when it begins.
+            _workerThread = New System.Threading.Thread(AddressOf .GenerarListadoVentasPorSecciones)
+            _workerThread.Start()
+
+            Dim VentanaEspera As New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, IsSilent)
+            VentanaEspera.Show()
+            Dim terminado As Boolean = vbFalse
+            ' Polls IsAlive and calls DoEvents so the wait window keeps repainting; the loop ends
+            ' the first time the thread is seen finished.
+            Do
+                terminado = _workerThread.IsAlive
+                Application.DoEvents()
+                If terminado = vbTrue Then VentanaEspera.StopAndClose()
+            Loop While terminado
+            ' ShowReportWindow has no leading dot, so it runs on this instance, not on
+            ' _reportWorker.
+            ShowReportWindow(My.Resources.Texto.Terminado)
+        End With
+    End Sub
+
+    Public Sub CrearListadoBeneficiosXSeccion(desde As Date, hasta As Date, seccion As Long, tiendaSel As String)
+        _reportWorker = New Listados_Estadisticas(_secondaryConnection, _accessConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, Caption, IsSilent)
+        With _reportWorker
+            ._storeSelection = tiendaSel
+            ._fromDate = desde
+            ._toDate = hasta
+            ' In this listing, _configLong2 carries the section number; FullList is not assigned
+            ' here.
+            ._configLong2 = seccion
+            _workerThread = New System.Threading.Thread(AddressOf .GenerateStatisticsListings)
+            _workerThread.Start()
+
+            Dim VentanaEspera As New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, IsSilent)
+            VentanaEspera.Show()
+            Dim terminado As Boolean = vbFalse
+            Do
+                terminado = _workerThread.IsAlive
+                Application.DoEvents()
+                If terminado = vbTrue Then VentanaEspera.StopAndClose()
+            Loop While terminado
+            ShowReportWindow(My.Resources.Texto.Terminado)
+        End With
+    End Sub
+
+End Class
