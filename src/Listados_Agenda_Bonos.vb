@@ -253,7 +253,7 @@ Public Class Listados_Agenda_Bonos
                 Dim dtServicios As DataTable = c.ConsultaBD_DataTable(sql)
 
                 Dim lista As String = StringTable.GetString(13530)
-                Dim aux As String = String.Join(lista, (From row In dtServicios Select row(StringTable.GetString(15593)).ToString()))
+                Dim aux As String = String.Join(lista, (From row In dtServicios Select texto = row(StringTable.GetString(15593)).ToString()))
 
                 nombreServicios = StringTable.GetString(13535) + aux
             End If

@@ -7,6 +7,45 @@
 Imports System.Data.OleDb
 
 Partial Public Class Listados_Estadisticas
+    ' Columns of the report table and of the MOV_ tables that the queries below read.
+    Private Const REFERENCIA As String = "REFERENCIA"
+    Private Const DESCRIPCION As String = "DESCRIPCION"
+    Private Const LINEA_OBRA As String = "LINEA_OBRA"
+    Private Const ESTADO As String = "ESTADO"
+    Private Const IMPORTE1 As String = "IMPORTE1"
+    Private Const IMPORTE2 As String = "IMPORTE2"
+    Private Const FECHA_ENTRADA As String = "FECHA_ENTRADA"
+    Private Const FECHA_SALIDA As String = "FECHA_SALIDA"
+    Private Const MOV_NUM_ALBARAN As String = "NUM_ALBARAN"
+    Private Const MOV_CONCEPTO As String = "CONCEPTO"
+    Private Const MOV_OBRA As String = "OBRA"
+    Private Const MOV_ART As String = "ART"
+    Private Const MOV_CANT As String = "CANT"
+    Private Const MOV_VALOR As String = "VALOR"
+    Private Const MOV_VALOR_C As String = "VALOR_C"
+    Private Const MOV_FECHA As String = "FECHA"
+    Private Const ESPACIO_ESPACIO As String = "  "
+    ' Texts of the report's SQL that the code keeps hidden: a job that reaches one stops there.
+    Private ReadOnly Property INSERT_NO_RESERVAS As String
+        Get
+            Return My.Resources.Oculto("INSERT_NO_RESERVAS")
+        End Get
+    End Property
+    Private ReadOnly Property INSERT_RESER_CAB As String
+        Get
+            Return My.Resources.Oculto("INSERT_RESER_CAB")
+        End Get
+    End Property
+    Private ReadOnly Property CONDICION_OBRA As String
+        Get
+            Return My.Resources.Oculto("CONDICION_OBRA")
+        End Get
+    End Property
+    Private ReadOnly Property INFORME_STOCK_EXCEDENTE_CRUZADA As String
+        Get
+            Return My.Resources.Oculto("INFORME_STOCK_EXCEDENTE_CRUZADA")
+        End Get
+    End Property
 
     Private Sub RebuildStatistics2()
         WriteConnection.GrabacionBD("")

@@ -121,7 +121,7 @@ Partial Public Class Listados_Estadisticas
         _reportWorker._storeSelection = tiendaSel
         _reportWorker._fromDate = desde
         _reportWorker._toDate = hasta
-        _workerThread = New System.Threading.Thread(AddressOf _reportWorker.CrearListado)
+        _workerThread = New System.Threading.Thread(AddressOf _reportWorker.ListadoGastos)
         _workerThread.Start()
         Dim f As New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, IsSilent)
         f.Show()

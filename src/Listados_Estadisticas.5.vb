@@ -42,6 +42,29 @@ Partial Public Class Listados_Estadisticas
 
     End Sub
 
+    ' Lists in informes the customers whose last sale is before _fromDate, of the selected store
+    ' when there is one.
+    Private Sub CrearListadoClientesPerdidos_Thr()
+        WriteConnection.GrabacionBD("delete from informes")
+        Dim tabla As New DataTable
+        Dim adaptador As New OleDbDataAdapter("SELECT * FROM informes", _accessConnection)
+        Dim generador As New OleDbCommandBuilder(adaptador)
+        adaptador.InsertCommand = generador.GetInsertCommand(True)
+        adaptador.Fill(tabla)
+        Dim lector As DataTableReader = QueryConnection.ConsultaBD_DataTableReader("SELECT clientes.idCliente, clientes.nombre, clientes.tienda, MAX(ventas.fecha) AS ultima FROM clientes INNER JOIN ventas ON ventas.idCliente=clientes.idCliente GROUP BY clientes.idCliente, clientes.nombre, clientes.tienda")
+        While lector.Read
+            If CDate(lector("ultima")) < _fromDate And (_storeSelection = "" Or lector("tienda").ToString = _storeSelection) Then
+                Dim fila As DataRow = tabla.NewRow
+                fila("codigo") = lector("idCliente")
+                fila("nombre") = lector("nombre")
+                fila("fecha") = lector("ultima")
+                tabla.Rows.Add(fila)
+            End If
+        End While
+        lector.Close()
+        adaptador.Update(tabla)
+    End Sub
+
     Public Sub CrearListadoRankingFacturacion(ByVal desde As Date, ByVal hasta As Date, ByVal List_Completo As Boolean, ByVal tiendaSel As String, ByVal XVisitas As Boolean)
 
         _reportWorker = New Listados_Estadisticas(_secondaryConnection, _accessConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, Caption, IsSilent)

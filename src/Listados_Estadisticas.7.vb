@@ -33,6 +33,33 @@ Partial Public Class Listados_Estadisticas
         End With
     End Sub
 
+    ' Writes to informes one row a section with the total of its sales from _fromDate to _toDate,
+    ' of the selected store when there is one.
+    Private Sub GenerarListadoVentasPorSecciones()
+        WriteConnection.GrabacionBD("delete from informes")
+        Dim tabla As New DataTable
+        Dim adaptador As New OleDb.OleDbDataAdapter("SELECT * FROM informes", _accessConnection)
+        Dim generador As New OleDb.OleDbCommandBuilder(adaptador)
+        adaptador.InsertCommand = generador.GetInsertCommand(True)
+        adaptador.Fill(tabla)
+        Dim totales As New Dictionary(Of String, Double)
+        Dim lector As DataTableReader = QueryConnection.ConsultaBD_DataTableReader("SELECT ventas.seccion, ventas.fecha, ventas.importe, ventas.tienda FROM ventas")
+        While lector.Read
+            If lector("fecha") >= _fromDate And lector("fecha") <= _toDate And (_storeSelection = "" Or lector("tienda").ToString = _storeSelection) Then
+                Dim seccion As String = lector("seccion").ToString
+                totales(seccion) = If(totales.ContainsKey(seccion), totales(seccion), 0) + IIf(IsDBNull(lector("importe")), 0, lector("importe"))
+            End If
+        End While
+        lector.Close()
+        For Each total In totales
+            Dim fila As DataRow = tabla.NewRow
+            fila("codigo") = total.Key
+            fila("entrada") = total.Value
+            tabla.Rows.Add(fila)
+        Next
+        adaptador.Update(tabla)
+    End Sub
+
     Public Sub CrearListadoBeneficiosXSeccion(desde As Date, hasta As Date, seccion As Long, tiendaSel As String)
         _reportWorker = New Listados_Estadisticas(_secondaryConnection, _accessConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, Caption, IsSilent)
         With _reportWorker

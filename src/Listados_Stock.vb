@@ -35,6 +35,8 @@ Public Class Listados_Stock
     Private desde As Date
     Private hasta As Date
     Private tipoMov As String
+    ' The Jet date literal layout, month first.
+    Private Const intFormatoSQL As String = "MM/dd/yyyy"
     ''' <summary>
     ''' Used as the Format pattern for the date bounds in the compras query; the constructor
     ''' replaces it with "es-ES" for some connections.
