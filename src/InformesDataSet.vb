@@ -23,9 +23,7 @@ Namespace InformesDataSetTableAdapters
 
         Public Function Fill(ByVal dataTable As DataTable) As Integer
             If ClearBeforeFill Then dataTable.Clear()
-            Using conexion As New OleDbConnection(My.Settings.ConexionInformes)
-                Return New OleDbDataAdapter("SELECT * FROM " & Tabla, conexion).Fill(dataTable)
-            End Using
+            Return New OleDbDataAdapter("SELECT * FROM " & Tabla, New OleDbConnection(My.Settings.ConexionInformes)).Fill(dataTable)
         End Function
     End Class
 

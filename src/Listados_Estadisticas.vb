@@ -79,7 +79,7 @@ Partial Public Class Listados_Estadisticas
         _reportTitle = _idiomaTrad
 
         ' Only the first row of Parametros is used, and DBNull columns become empty strings.
-        Dim rs As DataTableReader = QueryConnection.ConsultaBD_DataTableReader("SELECT NombreCliente,NombreTienda,NombreAlmacen FROM Parametros")
+        Dim rs As DataTableReader = QueryConnection.ConsultaBD_DataTableReader("SELECT NombreCliente,NombreTienda,NombreAlmacen,tipoFactura FROM Parametros")
         If rs.Read Then
             Me.UserName = IIf(IsDBNull(rs!NombreCliente), "", rs!NombreCliente)
             Me._branchCode = IIf(IsDBNull(rs!nombreTienda), "", rs!nombreTienda)

@@ -319,7 +319,7 @@ Public Class Listados_Stock
             End If
 
             linea.Item("literal1") = reader.Item("Literal1")
-            linea.Item("idioma") = IIf(IsDBNull(reader.Item("Idioma")), "", reader.Item("Idioma"))
+            linea.Item("idioma") = IIf(IsDBNull(reader.Item("Literal2")), "", reader.Item("Literal2"))
 
             Datatable1.Rows.Add(linea)
         Loop

@@ -12,8 +12,9 @@ Public Class frmEspera
 
 		colores = _col
 		redimension = _tam
-		' Zero converts to False, so a window built this way loops until StopAndClose is called.
-		cerrarAlFinal = 0
+		' Shown with ShowDialog and nothing to call StopAndClose, a window built this way closes
+		' itself once its bar is full.
+		cerrarAlFinal = True
 		idioma = _idioma
 
 		Call lanzarPrincipal(tamaño, posicion)

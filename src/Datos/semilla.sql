@@ -1,0 +1,16 @@
+-- A little seed data for the example and the tests.
+INSERT INTO Parametros VALUES ('Cliente', 'Norte', 'Central', 0);
+INSERT INTO configura (DIVISA, Nombre, Servidor) VALUES ('EUR', 'Datos', 'Agenda');
+INSERT INTO articulo VALUES (1, 'A1', 'Tornillo', 21), (2, 'A2', 'Tuerca', 10);
+INSERT INTO almacen VALUES (1), (3);
+INSERT INTO orden VALUES (1, 'Ferreteria');
+INSERT INTO compras VALUES
+ (1, 1, 1, 1, 'RECIBIDOS', 2.5, '2026-03-10 00:00:00', ''),
+ (2, 2, 1, 1, 'RECIBIDOS', 1.25, '2026-04-02 00:00:00', ''),
+ (3, 1, 1, 1, 'RECIBIDOS', 9, '2025-12-31 00:00:00', ''),
+ (4, 2, 1, 1, 'TRASPASOS ENTRE ALMACENES', 4, '2026-05-05 00:00:00', '3');
+INSERT INTO clientes VALUES (1, 'Ana', 'Norte'), (2, 'Luis', 'Norte');
+INSERT INTO ventas VALUES
+ (1, 1, 'Taller', 30, '2025-06-01 00:00:00', 'Norte'),
+ (2, 2, 'Taller', 20, '2026-02-01 00:00:00', 'Norte'),
+ (3, 2, 'Tienda', 15, '2026-02-03 00:00:00', 'Norte');
