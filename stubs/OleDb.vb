@@ -145,6 +145,7 @@ Namespace Global.System.Data.OleDb
         Friend Function Traducir(ByVal sql As String) As String
             sql = Fechas.Replace(sql, Function(m) "'" & Fecha(m.Groups(1).Value).ToString("yyyy-MM-dd HH:mm:ss") & "'")
             sql = Convert.Replace(sql, "CAST($1 AS TEXT)")
+            sql = Regex.Replace(sql, "^\s*DELETE\s+\*\s+FROM", "DELETE FROM", RegexOptions.IgnoreCase)
             Dim limite As Match = Top.Match(sql)
             If limite.Success Then sql = "SELECT " & sql.Substring(limite.Length) & " LIMIT " & limite.Groups(1).Value
             Return sql

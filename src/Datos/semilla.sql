@@ -9,8 +9,8 @@ INSERT INTO compras VALUES
  (2, 2, 1, 1, 'RECIBIDOS', 1.25, '2026-04-02 00:00:00', ''),
  (3, 1, 1, 1, 'RECIBIDOS', 9, '2025-12-31 00:00:00', ''),
  (4, 2, 1, 1, 'TRASPASOS ENTRE ALMACENES', 4, '2026-05-05 00:00:00', '3');
-INSERT INTO clientes VALUES (1, 'Ana', 'Norte'), (2, 'Luis', 'Norte');
-INSERT INTO ventas VALUES
+INSERT INTO clientes (idCliente, nombre, tienda, razon) VALUES (1, 'Ana', 'Norte', 'Ana S.L.'), (2, 'Luis', 'Norte', 'Luis S.A.');
+INSERT INTO ventas (idVenta, idCliente, seccion, importe, fecha, tienda) VALUES
  (1, 1, 'Taller', 30, '2025-06-01 00:00:00', 'Norte'),
  (2, 2, 'Taller', 20, '2026-02-01 00:00:00', 'Norte'),
  (3, 2, 'Tienda', 15, '2026-02-03 00:00:00', 'Norte');
