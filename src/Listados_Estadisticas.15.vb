@@ -126,7 +126,7 @@ Partial Public Class Listados_Estadisticas
         ' Single quotes are doubled so the user name and the espacio text stay inside their SQL
         ' string literals.
         WriteConnection.GrabacionBD("INSERT INTO TablaFiltrosTemporal (Filtro,[Valor_Filtro],[Valor_Filtro2]) VALUES ('" & Replace(UserName, "'", "''") & "','" & Replace(espacio, "'", "''") & "','')")
-        WriteConnection.GrabacionBD("INSERT INTO TablaFiltrosTemporal (Filtro,[Valor_Filtro],[Valor_Filtro2]) VALUES ('Desde','" & _fromDate.ToShortDateString() & "','Hasta','" & _toDate.ToShortDateString() & "')")
+        WriteConnection.GrabacionBD("INSERT INTO TablaFiltrosTemporal (Filtro,[Valor_Filtro],[Valor_Filtro2]) VALUES ('Desde','" & _fromDate.ToShortDateString() & "','" & _toDate.ToShortDateString() & "')")
     End Sub
 
     ''' <summary>
@@ -211,7 +211,7 @@ Partial Public Class Listados_Estadisticas
         ' exists at this point, including the user row inserted just before.
         WriteConnection.GrabacionBD("UPDATE TablaFiltrosTemporal SET [Valor_Filtro2]=" & FacturacionSuperior.ToString().Replace(".", ","))
         ' Inserted after the UPDATE, so this date row does not receive the amount.
-        WriteConnection.GrabacionBD("INSERT INTO TablaFiltrosTemporal (Filtro,[Valor_Filtro],[Valor_Filtro2]) VALUES ('Desde','" & _fromDate.ToShortDateString() & "','Hasta','" & _toDate.ToShortDateString() & "')")
+        WriteConnection.GrabacionBD("INSERT INTO TablaFiltrosTemporal (Filtro,[Valor_Filtro],[Valor_Filtro2]) VALUES ('Desde','" & _fromDate.ToShortDateString() & "','" & _toDate.ToShortDateString() & "')")
 
     End Sub
 

@@ -74,6 +74,7 @@ Partial Public Class Listados_Estadisticas
         ' The ranking also needs an end date, whereas the lost-customers report sets only
         ' _fromDate and leaves _toDate at its default.
         _reportWorker._toDate = hasta
+        _reportWorker.FullList = List_Completo
 
 
         _workerThread = New Thread(AddressOf _reportWorker.RebuildStatisticsTable)

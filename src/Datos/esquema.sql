@@ -12,7 +12,7 @@ CREATE TABLE informes (codigo TEXT, nombre TEXT, iva REAL, entrada REAL, fecha D
 CREATE TABLE clientes (idCliente INTEGER PRIMARY KEY, nombre TEXT, tienda TEXT, razon TEXT, nif TEXT, idTipoCliente INTEGER, tiendaBono TEXT);
 CREATE TABLE ventas (idVenta INTEGER PRIMARY KEY, idCliente INTEGER, seccion TEXT, importe REAL, fecha DATETIME, tienda TEXT, concepto TEXT, cant REAL, ticket INTEGER, formaPago TEXT);
 CREATE TABLE ventasBonos (idCliente INTEGER, importe REAL, fecha DATETIME, tienda TEXT, formaPago TEXT);
-CREATE TABLE TablaTemporal (Empresa_Razon_Social TEXT, Cliente_Cuenta TEXT, Nombre_Cliente TEXT, Orden_Larga_Cuenta TEXT, Total REAL);
+CREATE TABLE TablaTemporal (idEmpresa TEXT, nomEmpresa TEXT, Orden TEXT, Cliente TEXT, Desde TEXT, Hasta TEXT, Total_S_User REAL, Total_C_User REAL, Empresa TEXT, tienda TEXT, importe REAL);
 CREATE TABLE TablaFiltrosTemporal (Filtro TEXT, Valor_Filtro TEXT, Valor_Filtro2 TEXT);
 CREATE TABLE ELLETEC_EMPRESA (ID_Empresa INTEGER, EMPRESA_Razon_Social TEXT, Almacen_Defecto_Empresa INTEGER);
 CREATE TABLE ELLETEC_CLIENTE (Cliente_Cliente TEXT, Nombre_Cliente TEXT, Empresa_Trabajo_Cliente INTEGER, Agrupacion_Cliente TEXT);
@@ -22,3 +22,4 @@ CREATE TABLE ELLETEC_LINEAS_MATERIALES (ID_Linea INTEGER, ID_CUENTA INTEGER);
 CREATE TABLE ELLETEC_LINEAS_PRESUPUESTO (ID_CUENTA INTEGER, Precio_Linea REAL, Borrada INTEGER);
 CREATE TABLE gastos (Concepto TEXT, Formadepago TEXT, NumDocumento TEXT, Total REAL, Fecha DATETIME, CajadeVenta TEXT, Tienda TEXT);
 CREATE TABLE SubInformes (id INTEGER);
+CREATE TABLE TC_Ventas_Tickets (idTpv TEXT, fecha TEXT, periodo REAL, tickets INTEGER, concatenaIdTPVTicketPago TEXT);
