@@ -87,6 +87,36 @@ Public Class ListadosTests
     End Sub
 
     <Fact>
+    Public Sub Clients_by_amount_are_workshop_and_bodywork_clients_whose_lines_in_the_range_reach_it()
+        Dim estadisticas As Listados_Estadisticas = Crear(GetType(Listados_Estadisticas))
+        TerminaEnTextoOculto("c64fdf6c01357da43f1d0ea83f58e1d2e", Sub() estadisticas.CrearListadoClientesXImporte(#1/1/2026#, #12/31/2026#, 10))
+        Assert.Equal({"Talleres Sur|C1 - Pepe|OL-10|15"}, Filas("SELECT Empresa, tienda, orden, importe FROM TablaTemporal"))
+        Assert.Equal({"Cliente|Central Perteneciente a Norte|10", "Desde|01/01/2026|12/31/2026"}, Filas("SELECT * FROM TablaFiltrosTemporal"))
+    End Sub
+
+    ' A job whose worker thread stops (at hidden text, or at given SQL that the engine does not
+    ' take) ends its process, so each of these runs in the example, as the program starts it.
+    <Theory>
+    <InlineData("CrearListadoDescuentosRealizados 2026-01-01 2026-12-31 True """"", "Hidden text 10253")>
+    <InlineData("CrearListadoGastos 2026-01-01 2026-12-31 """"", "near ""MSG""")>
+    <InlineData("CrearListadoOcupacionXHoras 2026-01-01 2026-12-31 True """"", "Hidden number 7196")>
+    <InlineData("CrearListadoRankingFacturacion 2026-01-01 2026-12-31 True """" False", "near ""Declare""")>
+    <InlineData("CrearListadoBeneficiosXSeccion 2026-01-01 2026-12-31 1 """"", "Hidden text 27647")>
+    <InlineData("CrearListadoBeneficiosServicios 2026-01-01 2026-12-31 """"", "Empty SQL statement")>
+    <InlineData("CrearListadoBeneficiosAutores 2026-01-01 2026-12-31 1 """"", "Hidden text 27647")>
+    <InlineData("CrearListadoBeneficiosXMarca 2026-01-01 2026-12-31 1 """"", "Hidden text 66083")>
+    <InlineData("CrearListadoArreglos 2026-01-01 2026-12-31 1 """"", "near ""Asociado""")>
+    <InlineData("CrearListadoBeneficios 2026-01-01 2026-12-31 1 """"", "near ""CreacionTablasMemorialistados""")>
+    Public Sub Statistics_jobs_reach_their_worker_and_stop_there(ByVal argumentos As String, ByVal parada As String)
+        Using proceso = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", "Example.exe " & argumentos) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            Dim errores = proceso.StandardError.ReadToEndAsync()
+            Dim salida As String = proceso.StandardOutput.ReadToEnd() & errores.Result
+            proceso.WaitForExit()
+            Assert.Contains(parada, salida)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Agenda_and_vouchers_stop_at_the_hidden_date_format()
         Dim fallo = Assert.Throws(Of Reflection.TargetInvocationException)(Function() Crear(GetType(Listados_Agenda_Bonos)))
         Assert.Contains("15842", fallo.InnerException.Message)
