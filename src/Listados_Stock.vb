@@ -333,7 +333,7 @@ Public Class Listados_Stock
         ' Single quotes are doubled so the names cannot end the SQL string.
         conexionBD_Informes.GrabacionBD("UPDATE configura SET " _
         & "DIVISA='" & Replace(nIva, "'", "''") & "',nombre1='" & Replace(espacio, "'", "''") & "'," _
-        & "Desde=#" & Format(desde, "dd/MM/yyyy") & "#,Hasta=#" & Format(hasta, "dd/MM/yyyy") & "#")
+        & "Desde=#" & Format(desde, intFormatoSQL) & "#,Hasta=#" & Format(hasta, intFormatoSQL) & "#")
 
         If migracion = True Then
 

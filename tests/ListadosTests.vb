@@ -50,10 +50,10 @@ Public Class ListadosTests
     <Fact>
     Public Sub Stock_writes_received_goods_then_stops_at_the_hidden_report_check()
         Dim stock As Listados_Stock = Crear(GetType(Listados_Stock))
-        TerminaEnTextoOculto("c64fdf6c01357da43f1d0ea83f58e1d2e", Sub() stock.CrearListadoStock("0", #1/1/2026#, #12/31/2026#, ""))
-        Assert.Equal({"A1|Tornillo|2.5|ProveedorFerreteria|1", "A2|Tuerca|1.25|ProveedorFerreteria|1"},
-                     Filas("SELECT codigo, nombre, entrada, nombre2, descripcion FROM informes ORDER BY codigo"))
-        Assert.Equal({"EUR|Agenda - Datos|01/01/2026 00:00:00|12/31/2026 00:00:00"}, Filas("SELECT DIVISA, nombre1, Desde, Hasta FROM configura"))
+        TerminaEnTextoOculto("c64fdf6c01357da43f1d0ea83f58e1d2e", Sub() stock.CrearListadoStock("0", #3/10/2026#, #12/31/2026#, ""))
+        Assert.Equal({"A1|Tornillo|0.1|ProveedorFerreteria|1", "A2|Tuerca|1.25|ProveedorFerreteria|1"},
+                     Filas("SELECT codigo, nombre, CAST(entrada AS TEXT), nombre2, descripcion FROM informes ORDER BY codigo"))
+        Assert.Equal({"EUR|Agenda - Datos|03/10/2026 00:00:00|12/31/2026 00:00:00"}, Filas("SELECT DIVISA, nombre1, Desde, Hasta FROM configura"))
     End Sub
 
     <Fact>

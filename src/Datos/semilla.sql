@@ -5,7 +5,7 @@ INSERT INTO articulo VALUES (1, 'A1', 'Tornillo', 21), (2, 'A2', 'Tuerca', 10);
 INSERT INTO almacen VALUES (1), (3);
 INSERT INTO orden VALUES (1, 'Ferreteria');
 INSERT INTO compras VALUES
- (1, 1, 1, 1, 'RECIBIDOS', 2.5, '2026-03-10 00:00:00', ''),
+ (1, 1, 1, 1, 'RECIBIDOS', 0.1, '2026-03-10 00:00:00', ''),
  (2, 2, 1, 1, 'RECIBIDOS', 1.25, '2026-04-02 00:00:00', ''),
  (3, 1, 1, 1, 'RECIBIDOS', 9, '2025-12-31 00:00:00', ''),
  (4, 2, 1, 1, 'TRASPASOS ENTRE ALMACENES', 4, '2026-05-05 00:00:00', '3');
