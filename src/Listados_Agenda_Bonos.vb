@@ -225,7 +225,7 @@ Public Class Listados_Agenda_Bonos
 
         rd.Close()
         da.Update(dt)
-        cInfo.GrabacionBD(StringTable.GetString(12221) & _nombreEmpresa & StringTable.GetString(12282) & espacio & StringTable.GetString(12349) & titulo & StringTable.GetString(12416) & Format(_desde, StringTable.GetString(12495)) & StringTable.GetString(12516) & Format(_hasta, StringTable.GetString(12495)) & StringTable.GetString(11230))
+        cInfo.GrabacionBD(StringTable.GetString(12221) & Replace(_nombreEmpresa, "'", "''") & StringTable.GetString(12282) & Replace(espacio, "'", "''") & StringTable.GetString(12349) & titulo & StringTable.GetString(12416) & Format(_desde, StringTable.GetString(12495)) & StringTable.GetString(12516) & Format(_hasta, StringTable.GetString(12495)) & StringTable.GetString(11230))
 
         If cambiaCursor Then
             cInfo.GrabacionBD(StringTable.GetString(12533) & _tiendas & StringTable.GetString(11230))
@@ -408,7 +408,7 @@ Public Class Listados_Agenda_Bonos
 
         da.Update(dtMaestro)
 
-        cInfo.GrabacionBD(StringTable.GetString(12221) & _nombreEmpresa & StringTable.GetString(12282) & espacio & StringTable.GetString(12349) & titulo & StringTable.GetString(12416) & Format(Date.Now.AddDays(IntConstants.GetDouble(6736)), StringTable.GetString(12495)) & StringTable.GetString(12516) & Format(Date.Now, StringTable.GetString(12495)) & StringTable.GetString(11230))
+        cInfo.GrabacionBD(StringTable.GetString(12221) & Replace(_nombreEmpresa, "'", "''") & StringTable.GetString(12282) & Replace(espacio, "'", "''") & StringTable.GetString(12349) & titulo & StringTable.GetString(12416) & Format(Date.Now.AddDays(IntConstants.GetDouble(6736)), StringTable.GetString(12495)) & StringTable.GetString(12516) & Format(Date.Now, StringTable.GetString(12495)) & StringTable.GetString(11230))
 
         If cambiaCursor Then
             cInfo.GrabacionBD(StringTable.GetString(12533) & _tiendas & StringTable.GetString(11230))

@@ -161,8 +161,8 @@ Partial Public Class Listados_Estadisticas
         adapter.Update(dataTable)
         ' The user name gets its quotes doubled before it is embedded in the header statement.
         WriteConnection.GrabacionBD(INSERT_RESER_CAB & Replace(UserName, "'", "''") & "" & espacio & ";")
-        ' The site condition is written only when IsSilent is set.
-        If IsSilent Then
+        ' The site condition is written only when a site is selected.
+        If _storeSelection <> "" Then
             WriteConnection.GrabacionBD(CONDICION_OBRA & obraSql & "'" & ")")
         End If
         ' The dates are written in the current culture's short date format.

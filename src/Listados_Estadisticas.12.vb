@@ -72,7 +72,7 @@ Partial Public Class Listados_Estadisticas
 
             If Caption.Contains(StringTable.Get(29161)) Or Caption.Contains(StringTable.Get(29182)) Then
                 Dim TotalLiquidacion As Double = IntConstants.GetDouble(11400)
-                Dim cuentacontable As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dataReader(StringTable.Get(41047))), CStr(dataReader(StringTable.Get(30339))), TotalLiquidacion)
+                Dim cuentacontable As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dataReader(StringTable.Get(41047))), CStr(IIf(IsDBNull(dataReader(StringTable.Get(30339))), "", dataReader(StringTable.Get(30339)))), TotalLiquidacion)
                 oDR(StringTable.Get(30186)) = dataReader(StringTable.Get(40933)) & StringTable.Get(15606) & cuentacontable
                 If If(IsDBNull(dataReader(StringTable.Get(30339))), 1, 0) = IntConstants.Get(11408) Then
                     If dataReader(StringTable.Get(30339)).ToString.Length > IntConstants.Get(11412) And dataReader(StringTable.Get(30339)) <> StringTable.Get(30374) Then
@@ -136,7 +136,7 @@ Partial Public Class Listados_Estadisticas
 
             If Caption.Contains(StringTable.Get(29161)) Or Caption.Contains(StringTable.Get(29182)) Then
                 Dim TotalLiquidacion As Double = IntConstants.GetDouble(11532)
-                Dim cuentacontable As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dataReader(StringTable.Get(41047))), CStr(dataReader(StringTable.Get(30339))), TotalLiquidacion)
+                Dim cuentacontable As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dataReader(StringTable.Get(41047))), CStr(IIf(IsDBNull(dataReader(StringTable.Get(30339))), "", dataReader(StringTable.Get(30339)))), TotalLiquidacion)
                 oDR(StringTable.Get(30186)) = dataReader(StringTable.Get(40933)) & StringTable.Get(15606) & cuentacontable
                 If If(IsDBNull(dataReader(StringTable.Get(30339))), 1, 0) = IntConstants.Get(11540) Then
                     If dataReader(StringTable.Get(30339)).ToString.Length > IntConstants.Get(11544) And dataReader(StringTable.Get(30339)) <> StringTable.Get(30374) Then
@@ -199,7 +199,7 @@ Partial Public Class Listados_Estadisticas
 
             If Caption.Contains(StringTable.Get(29161)) Or Caption.Contains(StringTable.Get(29182)) Then
                 Dim TotalLiquidacion As Double = IntConstants.GetDouble(11664)
-                Dim cuentacontable As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dataReader(StringTable.Get(41047))), CStr(dataReader(StringTable.Get(30339))), TotalLiquidacion)
+                Dim cuentacontable As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dataReader(StringTable.Get(41047))), CStr(IIf(IsDBNull(dataReader(StringTable.Get(30339))), "", dataReader(StringTable.Get(30339)))), TotalLiquidacion)
                 oDR(StringTable.Get(30186)) = dataReader(StringTable.Get(40933)) & StringTable.Get(15606) & cuentacontable
                 If If(IsDBNull(dataReader(StringTable.Get(30339))), 1, 0) = IntConstants.Get(11672) Then
                     If dataReader(StringTable.Get(30339)).ToString.Length > IntConstants.Get(11676) And dataReader(StringTable.Get(30339)) <> StringTable.Get(30374) Then
@@ -219,7 +219,7 @@ Partial Public Class Listados_Estadisticas
         oAdap.Update(oDt1)
 
         WriteConnection.GrabacionBD(StringTable.Get(46424) & UserName & StringTable.Get(46483) & espacio & StringTable.Get(11230))
-        If IsSilent Then
+        If _storeSelection <> "" Then
             WriteConnection.GrabacionBD(StringTable.Get(46508) & _storeSelection & StringTable.Get(11230))
         End If
 

@@ -73,7 +73,7 @@ Partial Public Class Listados_Estadisticas
                 Dim _periodo As Double = 0
                 ' The returned text is appended to the date for display, and _periodo, which
                 ' starts at 0, is what periodo takes when a payment value is present.
-                Dim pagoSaldado As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(drControlOleDb("Tickets")), CStr(drControlOleDb("pago")), _periodo)
+                Dim pagoSaldado As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(drControlOleDb("Tickets")), CStr(IIf(IsDBNull(drControlOleDb("pago")), "", drControlOleDb("pago"))), _periodo)
                 row("fecha") = drControlOleDb("Fecha") & " - " & pagoSaldado
                 If IsDBNull(drControlOleDb("pago")) = False Then
                     ' Only payment values longer than one character replace the queried periodo;
@@ -130,7 +130,7 @@ Partial Public Class Listados_Estadisticas
             'Importes de Tickets de Entrada
             If Caption.Contains("TPV") Or Caption.Contains("PISCINA") Or Caption.Contains("TPV_BAR") Then
                 Dim _periodo As Double = 0
-                Dim pagoSaldado As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(drControlOleDb("Tickets")), CStr(drControlOleDb("pago")), _periodo)
+                Dim pagoSaldado As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(drControlOleDb("Tickets")), CStr(IIf(IsDBNull(drControlOleDb("pago")), "", drControlOleDb("pago"))), _periodo)
                 row("fecha") = drControlOleDb("Fecha") & " - " & pagoSaldado
                 If IsDBNull(drControlOleDb("pago")) = False Then
                     If drControlOleDb("pago").ToString.Length > 1 And drControlOleDb("pago") <> "" Then
@@ -156,9 +156,9 @@ Partial Public Class Listados_Estadisticas
             WriteConnection.GrabacionBD(" DELETE FROM TC_Listados_Ventas WHERE Familia LIKE '" & Replace(_storeSelection, "'", "''") & "';")
         End If
 
-        ' Uses ToShortDateString for the dates, not DateFormat, and keeps the same 23:59:00
+        ' Uses DateFormat for the dates, as the queries above do, and keeps the same 23:59:00
         ' end-of-day bound.
-        WriteConnection.GrabacionBD(StringTable.GetString(59472) & _fromDate.ToShortDateString() & StringTable.GetString(18636) & _toDate.ToShortDateString() & " 23:59:00# ")
+        WriteConnection.GrabacionBD(StringTable.GetString(59472) & Format(_fromDate, DateFormat) & StringTable.GetString(18636) & Format(_toDate, DateFormat) & " 23:59:00# ")
 
     End Sub
 

@@ -66,8 +66,8 @@ Partial Public Class Listados_Estadisticas
         consulta = "SELECT ''Taller Asociado '', ELLETEC_EMPRESA.EMPRESA_Razon_Social," & _
                    "    ''Orden'', ELLETEC_CUENTA.ORDEN_CUENTA," & _
                    "    ''Cliente'', ELLETEC_CUENTA.CLIENTE_CUENTA," & _
-                   "    ''Desde'', #'" & Format(_fromDate, DateFormat) & "'," & _
-                   "    ''Hasta'', #'" & Format(_toDate, DateFormat) & "'," & _
+                   "    ''Desde'', #" & Format(_fromDate, DateFormat) & "#," & _
+                   "    ''Hasta'', #" & Format(_toDate, DateFormat) & "#," & _
                    "    ''Total S/User'', [Sum([Precio_Total])]," & _
                    "    ''Total C/User'', [Sum((SELECT Sum(ELLETEC_LINEAS.Precio_Total) FROM ELLETEC_LINEAS WHERE ELLETEC_LINEAS.ID_CUENTA=ELLETEC_CUENTA.ORDEN_CUENTA AND ((ELLETEC_LINEAS.Confirmado)=Yes)) + (SELECT Sum(ELLETEC_LINEAS_PRESUPUESTO.Precio_Linea) FROM ELLETEC_LINEAS_PRESUPUESTO, ELLETEC_CUENTA WHERE ELLETEC_CUENTA.ORDEN_CUENTA=ELLETEC_LINEAS_PRESUPUESTO.ID_CUENTA AND ((ELLETEC_LINEAS_PRESUPUESTO.Borrada)=Yes)))]" & _
                    " FROM ELLETEC_CUENTA, ELLETEC_EMPRESA, ELLETEC_LINEAS" & _
@@ -95,8 +95,8 @@ Partial Public Class Listados_Estadisticas
         consulta = "SELECT ''Taller Asociado '', ELLETEC_EMPRESA.EMPRESA_Razon_Social," & _
                    "    ''Orden'', ELLETEC_CUENTA.ORDEN_CUENTA," & _
                    "    ''Cliente'', ELLETEC_CUENTA.CLIENTE_CUENTA," & _
-                   "    ''Desde'', #'" & Format(_fromDate, DateFormat) & "'," & _
-                   "    ''Hasta'', #'" & Format(_toDate, DateFormat) & "'," & _
+                   "    ''Desde'', #" & Format(_fromDate, DateFormat) & "#," & _
+                   "    ''Hasta'', #" & Format(_toDate, DateFormat) & "#," & _
                    "    ''Total S/User'', [Sum([Precio_Total])]," & _
                    "    ''Total C/User'', [Sum((SELECT Sum(ELLETEC_LINEAS.Precio_Total) FROM ELLETEC_LINEAS WHERE ELLETEC_LINEAS.ID_CUENTA=ELLETEC_CUENTA.ORDEN_CUENTA AND ((ELLETEC_LINEAS.Confirmado)=Yes)) + (SELECT Sum(ELLETEC_LINEAS_PRESUPUESTO.Precio_Linea) FROM ELLETEC_LINEAS_PRESUPUESTO, ELLETEC_CUENTA WHERE ELLETEC_CUENTA.ORDEN_CUENTA=ELLETEC_LINEAS_PRESUPUESTO.ID_CUENTA AND ((ELLETEC_LINEAS_PRESUPUESTO.Borrada)=Yes)))]" & _
                    " FROM ELLETEC_CUENTA, ELLETEC_EMPRESA, ELLETEC_LINEAS" & _
@@ -181,12 +181,12 @@ Partial Public Class Listados_Estadisticas
         Dim consulta As String
         ' Joins clients, companies, orders, lines and material lines, and keeps only lines dated
         ' within the inclusive range whose client grouping is Carroceria or Taller. The HAVING
-        ' threshold has every '.' replaced by ',': a string of "1500.5" becomes "1500,5".
+        ' threshold is written with a decimal point, as SQL takes it: 1500.5 stays "1500.5".
         Dim subconsulta As String = "SELECT ELLETEC_Empresa.Empresa_Razon_Social, ELLETEC_CUENTA.Cliente_Cuenta, ELLETEC_CLIENTE.Nombre_Cliente, ELLETEC_CUENTA.Orden_Larga_Cuenta, Sum(ELLETEC_LINEAS.Precio_Total) AS Total" & _
                                     " FROM ELLETEC_CLIENTE INNER JOIN ((ELLETEC_Empresa INNER JOIN ELLETEC_CUENTA ON ELLETEC_Empresa.ID_Empresa = ELLETEC_CUENTA.empresa_alamcen_elletec) INNER JOIN (ELLETEC_LINEAS INNER JOIN ELLETEC_LINEAS_MATERIALES ON (ELLETEC_LINEAS.ID_Linea = ELLETEC_LINEAS_MATERIALES.ID_Linea) AND (ELLETEC_LINEAS.ID_CUENTA = ELLETEC_LINEAS_MATERIALES.ID_CUENTA)) ON ELLETEC_CUENTA.Orden_Cuenta = ELLETEC_LINEAS.ID_CUENTA) ON (ELLETEC_CLIENTE.Empresa_Trabajo_Cliente = ELLETEC_Empresa.Almacen_Defecto_Empresa) AND (ELLETEC_CLIENTE.Cliente_Cliente = ELLETEC_CUENTA.Cliente_Cuenta)" & _
                                     " Where ((ELLETEC_LINEAS.Fecha >= #" & Format(_fromDate, DateFormat) & "#) And (ELLETEC_LINEAS.Fecha <= #" & Format(_toDate, DateFormat) & "#)) AND ((ELLETEC_CLIENTE.Agrupacion_Cliente='Carroceria') Or (ELLETEC_CLIENTE.Agrupacion_Cliente='Taller'))" & _
                                     " GROUP BY ELLETEC_Empresa.Empresa_Razon_Social, ELLETEC_CUENTA.Cliente_Cuenta, ELLETEC_CLIENTE.Nombre_Cliente, ELLETEC_CUENTA.Orden_Larga_Cuenta" & _
-                                    " HAVING Sum(ELLETEC_LINEAS.Precio_Total) >= " & FacturacionSuperior.ToString().Replace(".", ",")
+                                    " HAVING Sum(ELLETEC_LINEAS.Precio_Total) >= " & FacturacionSuperior.ToString(Globalization.CultureInfo.InvariantCulture)
         ' The outer query wraps the grouped subquery only to sort it, by company name and then by
         ' client code.
         consulta = "SELECT * FROM (" & subconsulta & ") ORDER BY Empresa_Razon_Social, Cliente_Cuenta"
@@ -209,7 +209,7 @@ Partial Public Class Listados_Estadisticas
         WriteConnection.GrabacionBD("INSERT INTO TablaFiltrosTemporal (Filtro,[Valor_Filtro],[Valor_Filtro2]) VALUES ('" & Replace(UserName, "'", "''") & "','" & Replace(espacio, "'", "''") & "','')")
         ' With no WHERE clause, this sets Valor_Filtro2 on every row of TablaFiltrosTemporal that
         ' exists at this point, including the user row inserted just before.
-        WriteConnection.GrabacionBD("UPDATE TablaFiltrosTemporal SET [Valor_Filtro2]=" & FacturacionSuperior.ToString().Replace(".", ","))
+        WriteConnection.GrabacionBD("UPDATE TablaFiltrosTemporal SET [Valor_Filtro2]=" & FacturacionSuperior.ToString(Globalization.CultureInfo.InvariantCulture))
         ' Inserted after the UPDATE, so this date row does not receive the amount.
         WriteConnection.GrabacionBD("INSERT INTO TablaFiltrosTemporal (Filtro,[Valor_Filtro],[Valor_Filtro2]) VALUES ('Desde','" & _fromDate.ToShortDateString() & "','" & _toDate.ToShortDateString() & "')")
 

@@ -54,7 +54,7 @@ Partial Public Class Listados_Estadisticas
             rowDescuentos(idioma.DevuelveTexto(15715)) = dtrDatos.Item(idioma.DevuelveTexto(17260))
 
             Dim PorcDesc As Integer = 0
-            If Cantidad > 0 Then
+            If Cantidad > 0 And dtrDatos.Item(idioma.DevuelveTexto(17205)) <> 0 Then
                 PorcDesc = CInt(((dtrDatos.Item(idioma.DevuelveTexto(17205)) - dtrDatos.Item(idioma.DevuelveTexto(17247))) / dtrDatos.Item(idioma.DevuelveTexto(17205))) * 100)
                 rowDescuentos(idioma.DevuelveTexto(17279)) = Math.Round(((dtrDatos.Item(idioma.DevuelveTexto(17205)) - dtrDatos.Item(idioma.DevuelveTexto(17247))) / dtrDatos.Item(idioma.DevuelveTexto(17205))) * 100, 2)
             Else
@@ -110,7 +110,7 @@ Partial Public Class Listados_Estadisticas
 
         WriteConnection.GrabacionBD(idioma.DevuelveTexto(12221) + UserName + idioma.DevuelveTexto(12282) + espacio + idioma.DevuelveTexto(18571) + _fromDate.ToShortDateString + idioma.DevuelveTexto(18636) + _toDate.ToShortDateString + idioma.DevuelveTexto(18701))
 
-        If IsSilent Then
+        If _storeSelection <> "" Then
             WriteConnection.GrabacionBD(idioma.DevuelveTexto(12533) + _storeSelection + idioma.DevuelveTexto(11230))
         End If
 

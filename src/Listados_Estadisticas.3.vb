@@ -27,12 +27,12 @@ Partial Public Class Listados_Estadisticas
         dafila_sqlite.InsertCommand = bldfila_sqlite.GetInsertCommand(True)
         dafila_sqlite.Fill(dtgtos_sqlite)
         Dim fechas(0 To 4) As String
-        ' Uses an inclusive BETWEEN against bounds formatted with DateFormat, so DateFormat must
-        ' yield the same digit layout as the SQL expression. Totalbase is added as a zero column.
-        fechas(0) = "select *, Truedecimal(0) as Totalbase from Gastos where ((cast(format(Gastos.fecha,'0000') & format(gastos.fecha,'00') & format(gastos.fecha,'00') as decimal)) between '"
-        fechas(1) = Format(_fromDate, DateFormat)
+        ' Uses an inclusive BETWEEN against bounds in the same year-month-day digit layout as the
+        ' SQL expression. Totalbase is added as a zero column.
+        fechas(0) = "select *, Truedecimal(0) as Totalbase from Gastos where ((cast(format(Gastos.fecha,'yyyy') & format(gastos.fecha,'mm') & format(gastos.fecha,'dd') as decimal)) between '"
+        fechas(1) = Format(_fromDate, "yyyyMMdd")
         fechas(2) = "' and '"
-        fechas(3) = Format(_toDate, DateFormat)
+        fechas(3) = Format(_toDate, "yyyyMMdd")
         fechas(4) = "')"
         Dim StrCadena_sqlite As String = String.Concat(fechas)
         ' An empty selection means no filter. Otherwise both CajadeVenta and Tienda must equal it,

@@ -225,7 +225,9 @@ Partial Public Class Listados_Estadisticas
             Texto_Sql_frases += mensaje_estandar(19800)
             lector = QueryConnection.ConsultaBD_DataTableReader(Texto_Sql_frases)
             fila = tabla.NewRow
+            inicio_dia2 = False
             If lector.Read Then
+                inicio_dia2 = True
                 fechaComparar = lector(mensaje_estandar(17003))
                 fila(mensaje_estandar(16990)) = lector(mensaje_estandar(17003))
                 CallByName(fila, mensaje_estandar(19925), CallType.Let, mensaje_estandar(19934) & (lector(mensaje_estandar(19945)) - IntConstants.GetInt32(7736)), lector(mensaje_estandar(19964)))
@@ -244,7 +246,7 @@ Partial Public Class Listados_Estadisticas
                     fila(mensaje_estandar(15671)) = lector(mensaje_estandar(19983))
                 End If
             End While
-            tabla.Rows.Add(fila)
+            If inicio_dia2 Then tabla.Rows.Add(fila)
         End If
 
         Adaptador.Update(tabla)
@@ -282,7 +284,7 @@ Partial Public Class Listados_Estadisticas
                                     mensaje_estandar(22513) + _toDate.ToString(mensaje_estandar(12495)) + _
                                     mensaje_estandar(11230))
 
-        If IsSilent Then
+        If _storeSelection <> "" Then
             WriteConnection.GrabacionBD(mensaje_estandar(12533) + _storeSelection + mensaje_estandar(11230))
         End If
     End Sub

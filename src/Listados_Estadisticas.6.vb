@@ -170,8 +170,8 @@ Partial Public Class Listados_Estadisticas
         WriteConnection.GrabacionBD("INSERT INTO [" & Replace(UserName, "]", "]]") & "] (Concepto) values('" & Replace(espacio, "'", "''") & "')")
         ' ToShortDateString formats the period with the current culture's short date pattern.
         WriteConnection.GrabacionBD("INSERT INTO ListadoParametros (Concepto,Cantidad) values('Periodo','Entre " & _fromDate.ToShortDateString & " y " & _toDate.ToShortDateString & "')")
-        ' The store filter is recorded as a parameter only when IsSilent is set.
-        If IsSilent Then
+        ' The store filter is recorded as a parameter only when a store is selected.
+        If _storeSelection <> "" Then
             WriteConnection.GrabacionBD("INSERT INTO ListadoParametros (Concepto,Cantidad) values('Solo para Tipo: ','" & Replace(_storeSelection, "'", "''") & "')")
         End If
     End Sub

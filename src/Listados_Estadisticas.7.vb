@@ -20,12 +20,12 @@ Partial Public Class Listados_Estadisticas
             Dim VentanaEspera As New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, IsSilent)
             VentanaEspera.Show()
             Dim terminado As Boolean = vbFalse
-            ' Polls IsAlive and calls DoEvents so the wait window keeps repainting; the loop ends
-            ' the first time the thread is seen finished.
+            ' Polls IsAlive and calls DoEvents so the wait window keeps repainting; the window is
+            ' closed and the loop ends the first time the thread is seen finished.
             Do
                 terminado = _workerThread.IsAlive
                 Application.DoEvents()
-                If terminado = vbTrue Then VentanaEspera.StopAndClose()
+                If terminado = vbFalse Then VentanaEspera.StopAndClose()
             Loop While terminado
             ' ShowReportWindow has no leading dot, so it runs on this instance, not on
             ' _reportWorker.
@@ -78,7 +78,7 @@ Partial Public Class Listados_Estadisticas
             Do
                 terminado = _workerThread.IsAlive
                 Application.DoEvents()
-                If terminado = vbTrue Then VentanaEspera.StopAndClose()
+                If terminado = vbFalse Then VentanaEspera.StopAndClose()
             Loop While terminado
             ShowReportWindow(My.Resources.Texto.Terminado)
         End With

@@ -64,7 +64,7 @@ Partial Public Class Listados_Estadisticas
             dw(StringTable.GetString(17156)) = dr(StringTable.GetString(41047))
             If Caption.Contains(StringTable.GetString(29161)) Or Caption.Contains(StringTable.GetString(29182)) Then
                 Dim importe As Double = IntConstants.GetDouble(10032)
-                Dim nombre As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dr(StringTable.GetString(41047))), CStr(dr(StringTable.GetString(30339))), importe)
+                Dim nombre As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dr(StringTable.GetString(41047))), CStr(IIf(IsDBNull(dr(StringTable.GetString(30339))), "", dr(StringTable.GetString(30339)))), importe)
                 dw(StringTable.GetString(30186)) = dr(StringTable.GetString(40933)) & StringTable.GetString(15606) & nombre
                 If If(IsDBNull(dr(StringTable.GetString(30339))), 1, 0) = IntConstants.GetInt(10040) Then
                     If CBool((dr(StringTable.GetString(30339)).ToString.Length > IntConstants.GetInt(10044)) And Operators.CompareObjectNotEqual(dr(StringTable.GetString(30339)), StringTable.GetString(30374), IntConstants.GetInt(10048) <> 0)) Then dw(StringTable.GetString(17279)) = importe
@@ -126,7 +126,7 @@ Partial Public Class Listados_Estadisticas
             dw(StringTable.GetString(17156)) = dr(StringTable.GetString(41047))
             If Caption.Contains(StringTable.GetString(29161)) Or Caption.Contains(StringTable.GetString(29182)) Then
                 Dim importe As Double = IntConstants.GetDouble(10176)
-                Dim nombre As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dr(StringTable.GetString(41047))), CStr(dr(StringTable.GetString(30339))), importe)
+                Dim nombre As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dr(StringTable.GetString(41047))), CStr(IIf(IsDBNull(dr(StringTable.GetString(30339))), "", dr(StringTable.GetString(30339)))), importe)
                 dw(StringTable.GetString(30186)) = dr(StringTable.GetString(40933)) & StringTable.GetString(15606) & nombre
                 If If(IsDBNull(dr(StringTable.GetString(30339))), 1, 0) = IntConstants.GetInt(10184) Then
                     If CBool((dr(StringTable.GetString(30339)).ToString.Length > IntConstants.GetInt(10188)) And Operators.CompareObjectNotEqual(dr(StringTable.GetString(30339)), StringTable.GetString(30374), IntConstants.GetInt(10192) <> 0)) Then dw(StringTable.GetString(17279)) = importe

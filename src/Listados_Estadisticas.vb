@@ -84,7 +84,7 @@ Partial Public Class Listados_Estadisticas
             Me.UserName = IIf(IsDBNull(rs!NombreCliente), "", rs!NombreCliente)
             Me._branchCode = IIf(IsDBNull(rs!nombreTienda), "", rs!nombreTienda)
             Me._companyCode = IIf(IsDBNull(rs!NombreAlmacen), "", rs!NombreAlmacen)
-            Me.impuestoincluido = IIf(IsDBNull(rs!tipoFactura), "No", rs!tipoFactura)
+            Me.impuestoincluido = IIf(IsDBNull(rs!tipoFactura), False, rs!tipoFactura)
         End If
         ' For example, a warehouse name "Central" and a shop name "Norte" give "Central
         ' Perteneciente a Norte".
@@ -95,7 +95,7 @@ Partial Public Class Listados_Estadisticas
         If LCase(QueryConnection._conexion.ConnectionString).Contains("jet oledb") Or
             LCase(QueryConnection._conexion.ConnectionString).Contains("mspersist adapter provider") Then
             Me._isAccessProvider = True
-            Me.DateFormat = "Facturas_Vta_Temporada"
+            Me.DateFormat = "MM/dd/yyyy"
         End If
 
         ' Under Option Compare Text the Caption test ignores case, and a connection matched only

@@ -120,7 +120,7 @@ Partial Public Class Listados_Estadisticas
             ' resultado replaces nombreEventosProdserv only when tpv_sm is non-null and non-empty.
             If Caption.Contains(":/(Bonos: Días)/") Or Caption.Contains(":/(Bono[Días])/") Then
                 Dim resultado As Double = 0
-                Dim nombre As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(rsProdServ("idCliente")), CStr(rsProdServ("tpv_sm")), resultado)
+                Dim nombre As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(rsProdServ("idCliente")), CStr(IIf(IsDBNull(rsProdServ("tpv_sm")), "", rsProdServ("tpv_sm"))), resultado)
                 NewFila("categoria") = rsProdServ("nif") & "" & nombre
                 If IsDBNull(rsProdServ("tpv_sm")) = False Then
                     If rsProdServ("tpv_sm").ToString().Length > 0 And rsProdServ("tpv_sm") <> "" Then
@@ -152,8 +152,8 @@ Partial Public Class Listados_Estadisticas
         ' ventaslineas joined to ventastpv, under the same date, limit and store conditions.
         If Caption.Contains(":/(Bonos: Días)/") Or Caption.Contains(":/(Bono[Días])/") Then
             sSql = String.Concat("Select clientes.nif as nif, clientes.nombre as nomCliente, ventaslineas.idCliente as idCliente" _
-             & " from ((ventas inner join ventaslineas on ventas.idVenta=ventasLineas.idVenta)) " _
-             & "inner join ventastpv on ventas.idVenta=ventastpv.idVenta inner join clientes on ventas.idCliente=clientes.idCliente " _
+             & " from ((ventas inner join ventaslineas on ventas.idVenta=ventasLineas.idVenta) " _
+             & "inner join ventastpv on ventas.idVenta=ventastpv.idVenta) inner join clientes on ventas.idCliente=clientes.idCliente " _
              & " where ventastpv.fecha>=#", Format(_fromDate, DateFormat), "# and ventastpv.fecha<=#", Format(_toDate, DateFormat), "#")
         End If
         If _configLong1 > 0 Then sSql = String.Concat(sSql, " and fechaLimiteBono>=#", CStr(_configLong1))
@@ -193,7 +193,7 @@ Partial Public Class Listados_Estadisticas
 
             If Caption.Contains(":/(Bonos: Días)/") Or Caption.Contains(":/(Bono[Días])/") Then
                 Dim resultado As Double = 0
-                Dim nombre As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(rsProdServ("idCliente")), CStr(rsProdServ("tpv_sm")), resultado)
+                Dim nombre As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(rsProdServ("idCliente")), CStr(IIf(IsDBNull(rsProdServ("tpv_sm")), "", rsProdServ("tpv_sm"))), resultado)
                 NewFila("categoria") = rsProdServ("nif") & "" & nombre
                 If IsDBNull(rsProdServ("tpv_sm")) = False Then
                     If rsProdServ("tpv_sm").ToString().Length > 0 And rsProdServ("tpv_sm") <> "" Then

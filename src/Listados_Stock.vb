@@ -39,7 +39,7 @@ Public Class Listados_Stock
     Private Const intFormatoSQL As String = "MM/dd/yyyy"
     ''' <summary>
     ''' Used as the Format pattern for the date bounds in the compras query; the constructor
-    ''' replaces it with "es-ES" for some connections.
+    ''' replaces it with the day-first "dd/MM/yyyy" for some connections.
     ''' </summary>
     Private formatoSQL As String = intFormatoSQL
     Dim formato_fecha_rallada As Boolean
@@ -89,7 +89,7 @@ Public Class Listados_Stock
         LCase(conexionBD._conexion.ConnectionString).Contains("192.168.0.192")) Then
 
             formato_fecha_rallada = True
-            formatoSQL = "es-ES"
+            formatoSQL = "dd/MM/yyyy"
         End If
 
         If secuencia = "Ventas" Then

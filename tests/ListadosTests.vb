@@ -9,7 +9,7 @@ Public Class ListadosTests
 
     ' The library's OleDb connection type (its stand-in), named through the library's assembly
     ' because System.Data.dll holds one of the same name.
-    Private Shared Function Conexion(ByVal fichero As String) As Object
+    Private Shared Function Conexion(ByVal fichero As String, Optional ByVal proveedor As String = "") As Object
         File.Delete(fichero)
         Using sqlite As New SqliteConnection("Data Source=" & fichero)
             sqlite.Open()
@@ -19,11 +19,11 @@ Public Class ListadosTests
                 End Using
             Next
         End Using
-        Return Activator.CreateInstance(GetType(Listados_Stock).Assembly.GetType("System.Data.OleDb.OleDbConnection"), "Data Source=" & fichero)
+        Return Activator.CreateInstance(GetType(Listados_Stock).Assembly.GetType("System.Data.OleDb.OleDbConnection"), proveedor & "Data Source=" & fichero)
     End Function
 
-    Private Shared Function Crear(ByVal clase As Type) As Object
-        Return Activator.CreateInstance(clase, Conexion("datos.db"), Conexion("informes.db"), New Point(100, 100), New Size(400, 120),
+    Private Shared Function Crear(ByVal clase As Type, Optional ByVal proveedor As String = "") As Object
+        Return Activator.CreateInstance(clase, Conexion("datos.db", proveedor), Conexion("informes.db"), New Point(100, 100), New Size(400, 120),
                                         New Colorear(Color.White, Color.SteelBlue, Color.LightYellow), New Redimensionar(), "es-ES", "Stocks", False)
     End Function
 
@@ -86,12 +86,13 @@ Public Class ListadosTests
         Assert.Equal({"Taller|20", "Tienda|15"}, Filas("SELECT codigo, entrada FROM informes ORDER BY codigo"))
     End Sub
 
+    ' On a Jet connection too, whose date literals are month first; a threshold with decimals.
     <Fact>
     Public Sub Clients_by_amount_are_workshop_and_bodywork_clients_whose_lines_in_the_range_reach_it()
-        Dim estadisticas As Listados_Estadisticas = Crear(GetType(Listados_Estadisticas))
-        TerminaEnTextoOculto("c64fdf6c01357da43f1d0ea83f58e1d2e", Sub() estadisticas.CrearListadoClientesXImporte(#1/1/2026#, #12/31/2026#, 10))
+        Dim estadisticas As Listados_Estadisticas = Crear(GetType(Listados_Estadisticas), "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Engine Type=5;")
+        TerminaEnTextoOculto("c64fdf6c01357da43f1d0ea83f58e1d2e", Sub() estadisticas.CrearListadoClientesXImporte(#1/1/2026#, #12/31/2026#, 10.5))
         Assert.Equal({"Talleres Sur|C1 - Pepe|OL-10|15"}, Filas("SELECT Empresa, tienda, orden, importe FROM TablaTemporal"))
-        Assert.Equal({"Cliente|Central Perteneciente a Norte|10", "Desde|01/01/2026|12/31/2026"}, Filas("SELECT * FROM TablaFiltrosTemporal"))
+        Assert.Equal({"Cliente|Central Perteneciente a Norte|10.5", "Desde|01/01/2026|12/31/2026"}, Filas("SELECT * FROM TablaFiltrosTemporal"))
     End Sub
 
     ' A job whose worker thread stops (at hidden text, or at given SQL that the engine does not

@@ -1,5 +1,5 @@
 -- A little seed data for the example and the tests.
-INSERT INTO Parametros VALUES ('Cliente', 'Norte', 'Central', 0);
+INSERT INTO Parametros VALUES ('Cliente', 'Norte', 'Central', NULL);
 INSERT INTO configura (DIVISA, Nombre, Servidor) VALUES ('EUR', 'Datos', 'Agenda');
 INSERT INTO articulo VALUES (1, 'A1', 'Tornillo', 21), (2, 'A2', 'Tuerca', 10);
 INSERT INTO almacen VALUES (1), (3);

@@ -216,7 +216,7 @@ Module DatabaseQueries
         Return result
     End Function
     Public Function IsSpecialCode(ByVal code As String) As Boolean
-        If code <> My.Resources.c372c2b9b3df4f92c27bb8a9e7a6ee19d = True Or code <> My.Resources.cd68248f02da2d0412ea8d8c88ef819e4 = True Or code <> My.Resources.c19968d557250aacbd4138a05f3c7aee3 = True Or code <> My.Resources.c648af983eef8cbca2a883b094973a3d7 = True Then
+        If code <> My.Resources.c372c2b9b3df4f92c27bb8a9e7a6ee19d = True And code <> My.Resources.cd68248f02da2d0412ea8d8c88ef819e4 = True And code <> My.Resources.c19968d557250aacbd4138a05f3c7aee3 = True And code <> My.Resources.c648af983eef8cbca2a883b094973a3d7 = True Then
             Return False
         Else
             Return True
