@@ -3,7 +3,7 @@
 ' parameters into a second instance of the class, runs that instance's Build method on a worker
 ' thread, and keeps a wait window alive on the calling thread until the worker ends. Each Build
 ' method empties TablaTemporal, reads rows with QueryConnection, inserts them through an
-' OleDbDataAdapter on _accessConnection, and writes the filter values to TablaFiltrosTemporal. The
+' OleDbDataAdapter on _reportsConnection, and writes the filter values to TablaFiltrosTemporal. The
 ' report is opened only after the thread has finished, so the temporary tables are complete by
 ' then.
 Imports System.Data.OleDb
@@ -13,21 +13,21 @@ Imports System.Threading
 Partial Public Class Listados_Estadisticas
 
     ''' <summary>
-    ''' Runs BuildArticlesReport on a worker thread, keeps the UI responsive with a wait window
+    ''' Runs ListadoArreglos on a worker thread, keeps the UI responsive with a wait window
     ''' while it runs, then opens the report over TablaTemporal.
     ''' </summary>
     Public Sub CrearListadoArreglos(desde As Date, hasta As Date, taller As Long, ByVal tiendaSel As String)
         ' A fresh worker instance per call, so the temporary-table work does not touch the state
         ' of the form that started it.
-        _reportWorker = New Listados_Estadisticas(_secondaryConnection, _accessConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, Caption, IsSilent)
+        _reportWorker = New Listados_Estadisticas(_dataConnection, _reportsConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _programType, _migration)
         _reportWorker._storeSelection = tiendaSel
         _reportWorker._fromDate = desde
         _reportWorker._toDate = hasta
         _reportWorker.WorkshopId = taller
         ' All fields are assigned before Start, so the new thread sees them.
-        _workerThread = New Thread(AddressOf _reportWorker.BuildArticlesReport)
+        _workerThread = New Thread(AddressOf _reportWorker.ListadoArreglos)
         _workerThread.Start()
-        Dim miEspera As New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, IsSilent)
+        Dim miEspera As New frmEspera(_dataConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _migration)
         miEspera.Show()
         Dim hayEspera As Boolean = True
         ' Polls the thread and pumps UI messages with DoEvents until the worker ends; the wait
@@ -47,14 +47,14 @@ Partial Public Class Listados_Estadisticas
     ''' Refills TablaTemporal with the workshop listing; it runs on the worker thread started by
     ''' CrearListadoArreglos.
     ''' </summary>
-    Private Sub BuildArticlesReport()
+    Private Sub ListadoArreglos()
         ' Empties the table first, so the report shows only this run's rows.
         WriteConnection.GrabacionBD("DELETE * FROM [TablaTemporal]")
         Dim rr As DataTableReader
         Dim dt As New DataTable
         ' An empty fill loads the table schema (idEmpresa, Orden, Total_C_User and so on), so
         ' NewRow creates rows with the right columns.
-        Dim da5 As New OleDbDataAdapter("SELECT * FROM [TablaTemporal]", _accessConnection)
+        Dim da5 As New OleDbDataAdapter("SELECT * FROM [TablaTemporal]", _reportsConnection)
         Dim dbcb As New OleDbCommandBuilder(da5)
         ' With True, the generated insert command uses column names for its parameter names.
         da5.InsertCommand = dbcb.GetInsertCommand(True)
@@ -125,7 +125,7 @@ Partial Public Class Listados_Estadisticas
         da5.Update(dt)
         ' Single quotes are doubled so the user name and the espacio text stay inside their SQL
         ' string literals.
-        WriteConnection.GrabacionBD("INSERT INTO TablaFiltrosTemporal (Filtro,[Valor_Filtro],[Valor_Filtro2]) VALUES ('" & Replace(UserName, "'", "''") & "','" & Replace(espacio, "'", "''") & "','')")
+        WriteConnection.GrabacionBD("INSERT INTO TablaFiltrosTemporal (Filtro,[Valor_Filtro],[Valor_Filtro2]) VALUES ('" & Replace(_clientName, "'", "''") & "','" & Replace(espacio, "'", "''") & "','')")
         WriteConnection.GrabacionBD("INSERT INTO TablaFiltrosTemporal (Filtro,[Valor_Filtro],[Valor_Filtro2]) VALUES ('Desde','" & _fromDate.ToShortDateString() & "','" & _toDate.ToShortDateString() & "')")
     End Sub
 
@@ -134,7 +134,7 @@ Partial Public Class Listados_Estadisticas
     ''' range reaches facturacion.
     ''' </summary>
     Public Sub CrearListadoClientesXImporte(desde As Date, hasta As Date, facturacion As Double)
-        _reportWorker = New Listados_Estadisticas(_secondaryConnection, _accessConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, Caption, IsSilent)
+        _reportWorker = New Listados_Estadisticas(_dataConnection, _reportsConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _programType, _migration)
         _reportWorker._fromDate = desde
         _reportWorker._toDate = hasta
         ' Sets the threshold on the worker instance, because BuildClientsByAmountReport reads it
@@ -142,7 +142,7 @@ Partial Public Class Listados_Estadisticas
         _reportWorker.FacturacionSuperior = facturacion
         _workerThread = New Thread(AddressOf _reportWorker.BuildClientsByAmountReport)
         _workerThread.Start()
-        Dim miEspera As New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, IsSilent)
+        Dim miEspera As New frmEspera(_dataConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _migration)
         miEspera.Show()
         Dim hayEspera As Boolean = True
         Do
@@ -164,7 +164,7 @@ Partial Public Class Listados_Estadisticas
     Friend Sub BuildClientsByAmountReport()
         WriteConnection.GrabacionBD("DELETE * FROM [TablaTemporal]")
         Dim dt As New DataTable
-        Dim da5 As New OleDbDataAdapter("SELECT * FROM [TablaTemporal]", _accessConnection)
+        Dim da5 As New OleDbDataAdapter("SELECT * FROM [TablaTemporal]", _reportsConnection)
         Dim dbcb As New OleDbCommandBuilder(da5)
         da5.InsertCommand = dbcb.GetInsertCommand(True)
         da5.Fill(dt)
@@ -206,7 +206,7 @@ Partial Public Class Listados_Estadisticas
 
         ' Inserts the added rows into TablaTemporal through InsertCommand.
         da5.Update(dt)
-        WriteConnection.GrabacionBD("INSERT INTO TablaFiltrosTemporal (Filtro,[Valor_Filtro],[Valor_Filtro2]) VALUES ('" & Replace(UserName, "'", "''") & "','" & Replace(espacio, "'", "''") & "','')")
+        WriteConnection.GrabacionBD("INSERT INTO TablaFiltrosTemporal (Filtro,[Valor_Filtro],[Valor_Filtro2]) VALUES ('" & Replace(_clientName, "'", "''") & "','" & Replace(espacio, "'", "''") & "','')")
         ' With no WHERE clause, this sets Valor_Filtro2 on every row of TablaFiltrosTemporal that
         ' exists at this point, including the user row inserted just before.
         WriteConnection.GrabacionBD("UPDATE TablaFiltrosTemporal SET [Valor_Filtro2]=" & FacturacionSuperior.ToString(Globalization.CultureInfo.InvariantCulture))

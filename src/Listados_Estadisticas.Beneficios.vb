@@ -2,9 +2,9 @@
 ' tables. When the cash filter is on and the start date is after LimitDate, a profit listing runs
 ' first. The listing table is then loaded through an OleDb adapter. Three queries follow: header
 ' records, line records, and budget lines priced by customer type. Each switches to sales, TPV
-' sales and hour vouchers when the caption carries a voucher-day marker, and every result row
+' sales and hour vouchers when the program type carries a voucher-day marker, and every result row
 ' becomes one new DataRow. Only after all three loops does a single Update insert those rows. The
-' saved listing query is then copied into the table named by UserName, and the copied rows are
+' saved listing query is then copied into the table named by _clientName, and the copied rows are
 ' stamped with the range.
 Imports Microsoft.Reporting.WinForms
 Imports System.Drawing.Printing
@@ -18,10 +18,10 @@ Partial Public Class Listados_Estadisticas
 
 
     ''' <summary>
-    ''' Takes no parameters; dates, store selection, caption, connections and mode flags all come
+    ''' Takes no parameters; dates, store selection, program type, connections and mode flags all come
     ''' from the class fields, so they must be set before the call.
     ''' </summary>
-    Private Sub FillStatisticsTable()
+    Private Sub ListadoBeneficios()
 
         WriteConnection.GrabacionBD("CreacionTablasMemorialistados")
 
@@ -36,10 +36,10 @@ Partial Public Class Listados_Estadisticas
         If ApplyCashFilter = True Then
             'Primero calculo el resultado total
             If _fromDate > LimitDate Then
-                ' Passes the same range and store selection on, with _configLong1 converted by
+                ' Passes the same range and store selection on, with _supplierId converted by
                 ' CInt, which raises OverflowException for values outside the Int32 range.
-                Dim objEstad As New Listados_Caja_Ventas_Tpv.Listados_Estadisticas(_secondaryConnection, _accessConnection, _reportTitle, Caption, IsSilent, _fromDate, _toDate, FullList, _storeSelection, _
-                                                                                            CInt(_configLong1))
+                Dim objEstad As New Listados_Caja_Ventas_Tpv.Listados_Estadisticas(_dataConnection, _reportsConnection, _language, _programType, _migration, _fromDate, _toDate, FullList, _storeSelection, _
+                                                                                            CInt(_supplierId))
                 ' CrearListadoBeneficios runs only if the constructor left continuar set to True.
                 If (objEstad.continuar = True) Then
                     objEstad.CrearListadoBeneficios()
@@ -50,7 +50,7 @@ Partial Public Class Listados_Estadisticas
 
         'Creo una tabla en blanco, que será la utilizada
         dtMemoria = New DataTable
-        adpMemoria = New OleDbDataAdapter("MemorialistadosSelectCamposTodos", _accessConnection)
+        adpMemoria = New OleDbDataAdapter("MemorialistadosSelectCamposTodos", _reportsConnection)
         cbMemoria = New OleDbCommandBuilder(adpMemoria)
         adpMemoria.InsertCommand = cbMemoria.GetInsertCommand(True)
         adpMemoria.Fill(dtMemoria)
@@ -64,16 +64,16 @@ Partial Public Class Listados_Estadisticas
         sSql = String.Concat("Select clientes.nif as nif, clientes.nombre as nomCliente, averias.idCliente as idCliente" _
            & " from averias inner join clientes on averias.idCliente=clientes.idCliente " _
            & " where averias.fecha>=#", Format(_fromDate, DateFormat), "# and averias.fecha<=#", Format(_toDate, DateFormat), "#")
-        ' Either spelling of the voucher-day marker in Caption switches the source from averias to
+        ' Either spelling of the voucher-day marker in _programType switches the source from averias to
         ' ventas joined with ventastpv, filtered on the TPV date.
-        If Caption.Contains(":/(Bonos: Días)/") Or Caption.Contains(":/(Bono[Días])/") Then
+        If _programType.Contains(":/(Bonos: Días)/") Or _programType.Contains(":/(Bono[Días])/") Then
             sSql = String.Concat("Select clientes.nif as nif, clientes.nombre as nomCliente, ventas.idCliente as idCliente" _
            & " from (ventas inner join ventastpv on ventas.idVenta=ventastpv.idVenta) inner join clientes on ventas.idCliente=clientes.idCliente " _
            & " where ventastpv.fecha>=#", Format(_fromDate, DateFormat), "# and ventastpv.fecha<=#", Format(_toDate, DateFormat), "#")
         End If
-        ' A positive _configLong1 appends a fechaLimiteBono condition with its value as text after
+        ' A positive _supplierId appends a fechaLimiteBono condition with its value as text after
         ' a # delimiter; zero or a negative value adds nothing.
-        If _configLong1 > 0 Then sSql = String.Concat(sSql, " and fechaLimiteBono>=#", CStr(_configLong1))
+        If _supplierId > 0 Then sSql = String.Concat(sSql, " and fechaLimiteBono>=#", CStr(_supplierId))
 
         ' An empty store selection leaves the query as is; otherwise the selection text is
         ' concatenated after " and " into the condition.
@@ -118,7 +118,7 @@ Partial Public Class Listados_Estadisticas
             ' In voucher mode GetNameAndAmount receives the customer id and tpv_sm as text and
             ' fills resultado by reference. The returned name is appended to nif in categoria, and
             ' resultado replaces nombreEventosProdserv only when tpv_sm is non-null and non-empty.
-            If Caption.Contains(":/(Bonos: Días)/") Or Caption.Contains(":/(Bono[Días])/") Then
+            If _programType.Contains(":/(Bonos: Días)/") Or _programType.Contains(":/(Bono[Días])/") Then
                 Dim resultado As Double = 0
                 Dim nombre As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(rsProdServ("idCliente")), CStr(IIf(IsDBNull(rsProdServ("tpv_sm")), "", rsProdServ("tpv_sm"))), resultado)
                 NewFila("categoria") = rsProdServ("nif") & "" & nombre
@@ -150,13 +150,13 @@ Partial Public Class Listados_Estadisticas
          & " where averias.fecha>=#", Format(_fromDate, DateFormat), "# and averias.fecha<=#", Format(_toDate, DateFormat), "#")
         ' This second pass reads line-level records, averiaslineas or, in voucher mode,
         ' ventaslineas joined to ventastpv, under the same date, limit and store conditions.
-        If Caption.Contains(":/(Bonos: Días)/") Or Caption.Contains(":/(Bono[Días])/") Then
+        If _programType.Contains(":/(Bonos: Días)/") Or _programType.Contains(":/(Bono[Días])/") Then
             sSql = String.Concat("Select clientes.nif as nif, clientes.nombre as nomCliente, ventaslineas.idCliente as idCliente" _
              & " from ((ventas inner join ventaslineas on ventas.idVenta=ventasLineas.idVenta) " _
              & "inner join ventastpv on ventas.idVenta=ventastpv.idVenta) inner join clientes on ventas.idCliente=clientes.idCliente " _
              & " where ventastpv.fecha>=#", Format(_fromDate, DateFormat), "# and ventastpv.fecha<=#", Format(_toDate, DateFormat), "#")
         End If
-        If _configLong1 > 0 Then sSql = String.Concat(sSql, " and fechaLimiteBono>=#", CStr(_configLong1))
+        If _supplierId > 0 Then sSql = String.Concat(sSql, " and fechaLimiteBono>=#", CStr(_supplierId))
 
         If _storeSelection = "" Then : Else : sSql = String.Concat(sSql, " and ", _storeSelection, "", _storeSelection, "", _storeSelection, "", _storeSelection, "")
         End If
@@ -191,7 +191,7 @@ Partial Public Class Listados_Estadisticas
             NewFila("eventosProdserv") = rsProdServ("idCliente")
 
 
-            If Caption.Contains(":/(Bonos: Días)/") Or Caption.Contains(":/(Bono[Días])/") Then
+            If _programType.Contains(":/(Bonos: Días)/") Or _programType.Contains(":/(Bono[Días])/") Then
                 Dim resultado As Double = 0
                 Dim nombre As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(rsProdServ("idCliente")), CStr(IIf(IsDBNull(rsProdServ("tpv_sm")), "", rsProdServ("tpv_sm"))), resultado)
                 NewFila("categoria") = rsProdServ("nif") & "" & nombre
@@ -224,7 +224,7 @@ Partial Public Class Listados_Estadisticas
          & " and presupuestos.fecha >=#", Format(_fromDate, DateFormat), "# and presupuestos.fecha<=#", Format(_toDate, DateFormat), "#")
         ' In voucher mode the price join by customer type is replaced with bonosHoras rows whose
         ' idT matches the budget line.
-        If Caption.Contains(":/(Bonos: Días)/") Or Caption.Contains(":/(Bono[Días])/") Then
+        If _programType.Contains(":/(Bonos: Días)/") Or _programType.Contains(":/(Bono[Días])/") Then
             sSql = String.Concat("Select * " _
              & " from productoservicio inner join presupuestolineas on" _
               & " productoServicio.IdProdServ=presupuestoLineas.IdProdServ Inner join bonoshoras on " _
@@ -233,7 +233,7 @@ Partial Public Class Listados_Estadisticas
              & "  and presupuestos.idCliente=clientes.idCliente" _
              & " and presupuestos.fecha >=#", Format(_fromDate, DateFormat), "# and presupuestos.fecha<=#", Format(_toDate, DateFormat), "#")
         End If
-        If _configLong1 > 0 Then sSql = String.Concat(sSql, " and fechaLimiteBono>=#", CStr(_configLong1))
+        If _supplierId > 0 Then sSql = String.Concat(sSql, " and fechaLimiteBono>=#", CStr(_supplierId))
 
         If _storeSelection = "" Then : Else : sSql = String.Concat(sSql, " and ", _storeSelection, "", _storeSelection, "", _storeSelection, "", _storeSelection, "")
         End If
@@ -288,7 +288,7 @@ Partial Public Class Listados_Estadisticas
 
             ' Unlike the first two loops, the voucher lookup here runs only when tpv_sm is
             ' non-null, and the row otherwise keeps the values set above.
-            If Caption.Contains(":/(Bonos: Días)/") Or Caption.Contains(":/(Bono[Días])/") Then
+            If _programType.Contains(":/(Bonos: Días)/") Or _programType.Contains(":/(Bono[Días])/") Then
                 If IsDBNull(rsProdServ("tpv_sm")) = False Then
                     Dim resultado As Double = 0
                     Dim nombre As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(rsProdServ("idCliente")), CStr(rsProdServ("tpv_sm")), resultado)
@@ -309,14 +309,14 @@ Partial Public Class Listados_Estadisticas
         adpMemoria.Update(dtMemoria)
 
 
-        ' Appends the saved query's rows, ordered by tpv_sm, to the table named by UserName, with
+        ' Appends the saved query's rows, ordered by tpv_sm, to the table named by _clientName, with
         ' espacio placed before the query name; it must follow Update so the inserted rows are
         ' included.
-        WriteConnection.GrabacionBD(String.Concat("insert into ", UserName, " Select * from ", espacio, "MemorialistadosSelectCamposTodos order by tpv_sm;"))
+        WriteConnection.GrabacionBD(String.Concat("insert into ", _clientName, " Select * from ", espacio, "MemorialistadosSelectCamposTodos order by tpv_sm;"))
 
-        ' Only in silent mode: rows whose nombreProdServ contains "Al Contado", matched with
+        ' Only in migration mode: rows whose nombreProdServ contains "Al Contado", matched with
         ' Access Like and * wildcards, get the store selection text in eventosDtoExtra.
-        If IsSilent = True Then WriteConnection.GrabacionBD("update  set eventosDtoExtra= '" & _storeSelection & "' where ((([].[nombreProdServ] ) Like ""*Al Contado*""));")
+        If _migration = True Then WriteConnection.GrabacionBD("update  set eventosDtoExtra= '" & _storeSelection & "' where ((([].[nombreProdServ] ) Like ""*Al Contado*""));")
 
         ' Stamps all rows with fecha and fechaHasta as short date strings in the current culture's
         ' format, with no where clause limiting the rows.

@@ -8,12 +8,12 @@ Imports App.Queries
 
 Partial Public Class Listados_Estadisticas
 
-    Private Sub GenerateStatisticsReport()
+    Private Sub ListadoBeneficiosAutores()
 
 
         WriteConnection.GrabacionBD(StringTable.Get(27647))
         Dim oDt1 As New DataTable, oAdap As OleDbDataAdapter
-        oAdap = New OleDbDataAdapter(StringTable.Get(10298), _accessConnection)
+        oAdap = New OleDbDataAdapter(StringTable.Get(10298), _reportsConnection)
         Dim CmBd As OleDbCommandBuilder = New OleDbCommandBuilder(oAdap)
 
         oAdap.InsertCommand = CmBd.GetInsertCommand(IntConstants.Get(11284) <> 0) ' <-- Esto es necesario
@@ -27,7 +27,7 @@ Partial Public Class Listados_Estadisticas
                     & StringTable.Get(18701)
 
 
-        If Caption.Contains(StringTable.Get(29161)) Or Caption.Contains(StringTable.Get(29182)) Then
+        If _programType.Contains(StringTable.Get(29161)) Or _programType.Contains(StringTable.Get(29182)) Then
             sentencia = StringTable.Get(60836) & Format(_fromDate, DateFormat) _
                       & StringTable.Get(11153) & Format(_toDate, DateFormat) _
                       & StringTable.Get(18701)
@@ -70,7 +70,7 @@ Partial Public Class Listados_Estadisticas
             oDR(StringTable.Get(17120)) = dataReader(StringTable.Get(41047))
             oDR(StringTable.Get(17156)) = dataReader(StringTable.Get(41047))
 
-            If Caption.Contains(StringTable.Get(29161)) Or Caption.Contains(StringTable.Get(29182)) Then
+            If _programType.Contains(StringTable.Get(29161)) Or _programType.Contains(StringTable.Get(29182)) Then
                 Dim TotalLiquidacion As Double = IntConstants.GetDouble(11400)
                 Dim cuentacontable As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dataReader(StringTable.Get(41047))), CStr(IIf(IsDBNull(dataReader(StringTable.Get(30339))), "", dataReader(StringTable.Get(30339)))), TotalLiquidacion)
                 oDR(StringTable.Get(30186)) = dataReader(StringTable.Get(40933)) & StringTable.Get(15606) & cuentacontable
@@ -91,7 +91,7 @@ Partial Public Class Listados_Estadisticas
                     & StringTable.Get(11153) & Format(_toDate, DateFormat) _
                     & StringTable.Get(18701)
 
-        If Caption.Contains(StringTable.Get(29161)) Or Caption.Contains(StringTable.Get(29182)) Then
+        If _programType.Contains(StringTable.Get(29161)) Or _programType.Contains(StringTable.Get(29182)) Then
             sentencia = StringTable.Get(63516) & Format(_fromDate, DateFormat) _
                          & StringTable.Get(11153) & Format(_toDate, DateFormat) _
                          & StringTable.Get(18701)
@@ -134,7 +134,7 @@ Partial Public Class Listados_Estadisticas
             oDR(StringTable.Get(17120)) = dataReader(StringTable.Get(41047))
             oDR(StringTable.Get(17156)) = dataReader(StringTable.Get(41047))
 
-            If Caption.Contains(StringTable.Get(29161)) Or Caption.Contains(StringTable.Get(29182)) Then
+            If _programType.Contains(StringTable.Get(29161)) Or _programType.Contains(StringTable.Get(29182)) Then
                 Dim TotalLiquidacion As Double = IntConstants.GetDouble(11532)
                 Dim cuentacontable As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dataReader(StringTable.Get(41047))), CStr(IIf(IsDBNull(dataReader(StringTable.Get(30339))), "", dataReader(StringTable.Get(30339)))), TotalLiquidacion)
                 oDR(StringTable.Get(30186)) = dataReader(StringTable.Get(40933)) & StringTable.Get(15606) & cuentacontable
@@ -154,7 +154,7 @@ Partial Public Class Listados_Estadisticas
                     & StringTable.Get(11153) & Format(_toDate, DateFormat) _
                     & StringTable.Get(18701)
 
-        If Caption.Contains(StringTable.Get(29161)) Or Caption.Contains(StringTable.Get(29182)) Then
+        If _programType.Contains(StringTable.Get(29161)) Or _programType.Contains(StringTable.Get(29182)) Then
             sentencia = StringTable.Get(64812) & Format(_fromDate, DateFormat) _
                          & StringTable.Get(11153) & Format(_toDate, DateFormat) _
                          & StringTable.Get(18701)
@@ -197,7 +197,7 @@ Partial Public Class Listados_Estadisticas
             oDR(StringTable.Get(17120)) = dataReader(StringTable.Get(41047))
             oDR(StringTable.Get(17156)) = dataReader(StringTable.Get(41047))
 
-            If Caption.Contains(StringTable.Get(29161)) Or Caption.Contains(StringTable.Get(29182)) Then
+            If _programType.Contains(StringTable.Get(29161)) Or _programType.Contains(StringTable.Get(29182)) Then
                 Dim TotalLiquidacion As Double = IntConstants.GetDouble(11664)
                 Dim cuentacontable As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dataReader(StringTable.Get(41047))), CStr(IIf(IsDBNull(dataReader(StringTable.Get(30339))), "", dataReader(StringTable.Get(30339)))), TotalLiquidacion)
                 oDR(StringTable.Get(30186)) = dataReader(StringTable.Get(40933)) & StringTable.Get(15606) & cuentacontable
@@ -218,7 +218,7 @@ Partial Public Class Listados_Estadisticas
 
         oAdap.Update(oDt1)
 
-        WriteConnection.GrabacionBD(StringTable.Get(46424) & UserName & StringTable.Get(46483) & espacio & StringTable.Get(11230))
+        WriteConnection.GrabacionBD(StringTable.Get(46424) & _clientName & StringTable.Get(46483) & espacio & StringTable.Get(11230))
         If _storeSelection <> "" Then
             WriteConnection.GrabacionBD(StringTable.Get(46508) & _storeSelection & StringTable.Get(11230))
         End If

@@ -47,14 +47,14 @@ Partial Public Class Listados_Estadisticas
         End Get
     End Property
 
-    Private Sub RebuildStatistics2()
+    Private Sub ListadoBeneficiosServicios()
         WriteConnection.GrabacionBD("")
         Dim rs_cruzada As DataTableReader
         Dim dataTable As New DataTable
         ' The command builder derives its insert command from this adapter's select query, so the
         ' insert must be generated before Update runs. Fill also gives the in-memory table the
         ' columns the new rows need.
-        Dim adapter As New OleDbDataAdapter(INSERT_NO_RESERVAS, _accessConnection)
+        Dim adapter As New OleDbDataAdapter(INSERT_NO_RESERVAS, _reportsConnection)
         Dim builder As New OleDbCommandBuilder(adapter)
         adapter.InsertCommand = builder.GetInsertCommand(True)
         adapter.Fill(dataTable)
@@ -160,7 +160,7 @@ Partial Public Class Listados_Estadisticas
         ' writes below run.
         adapter.Update(dataTable)
         ' The user name gets its quotes doubled before it is embedded in the header statement.
-        WriteConnection.GrabacionBD(INSERT_RESER_CAB & Replace(UserName, "'", "''") & "" & espacio & ";")
+        WriteConnection.GrabacionBD(INSERT_RESER_CAB & Replace(_clientName, "'", "''") & "" & espacio & ";")
         ' The site condition is written only when a site is selected.
         If _storeSelection <> "" Then
             WriteConnection.GrabacionBD(CONDICION_OBRA & obraSql & "'" & ")")

@@ -2,14 +2,14 @@
 ' store. Each pass runs a query and turns every row it returns into a new DataRow in one
 ' adapter-backed DataTable, and a single Update then writes all of those rows. The second pass
 ' negates two amount columns, so its rows offset the first pass's rows in any totals. When the
-' caption marks a point-of-sale or pool listing, both passes switch to alternate queries, and each
+' program type marks a point-of-sale or pool listing, both passes switch to alternate queries, and each
 ' row also gets payment text and a payment-specific period. Finally, listing tables are cleared
 ' and refreshed from the same range.
 Imports System.Data.OleDb
 Imports App.Queries
 
 Partial Public Class Listados_Estadisticas
-    Private Sub RebuildStatisticsTables()
+    Private Sub ListadoBeneficiosXMarca()
 
         ' Clearing first keeps earlier results out of the rebuilt table; the rows added below are
         ' later sent as inserts.
@@ -17,7 +17,7 @@ Partial Public Class Listados_Estadisticas
 
         Dim tabla As New DataTable
         Dim consultaOleDb As String
-        Dim adp As New OleDbDataAdapter("SELECT * From TC_Ventas_Tickets;", _accessConnection)
+        Dim adp As New OleDbDataAdapter("SELECT * From TC_Ventas_Tickets;", _reportsConnection)
         Dim adpControl As New OleDbCommandBuilder(adp)
         ' Passing True names the generated insert parameters after the columns, so they line up
         ' with the DataRow fields set below.
@@ -28,7 +28,7 @@ Partial Public Class Listados_Estadisticas
         ' The end bound gets " 23:59:00" appended so the whole last day is included; a range
         ' ending on 31 March covers up to 31 March 23:59:00.
         consultaOleDb = StringTable.GetString(66083) & Format(_fromDate, DateFormat) & StringTable.GetString(11153) & Format(_toDate, DateFormat) & " 23:59:00# "
-        If Caption.Contains("TPV") Or Caption.Contains("PISCINA") Or Caption.Contains("TPV_BAR") Then
+        If _programType.Contains("TPV") Or _programType.Contains("PISCINA") Or _programType.Contains("TPV_BAR") Then
             consultaOleDb = StringTable.GetString(67256) & Format(_fromDate, DateFormat) & StringTable.GetString(11153) & Format(_toDate, DateFormat) & " 23:59:00# "
         End If
 
@@ -69,7 +69,7 @@ Partial Public Class Listados_Estadisticas
             ' below by ticket plus payment.
             row("concatenaIdTPVTicketPago") = drControlOleDb("Tickets")
             'Importes de Tickets de Salida
-            If Caption.Contains("TPV") Or Caption.Contains("PISCINA") Or Caption.Contains("TPV_BAR") Then
+            If _programType.Contains("TPV") Or _programType.Contains("PISCINA") Or _programType.Contains("TPV_BAR") Then
                 Dim _periodo As Double = 0
                 ' The returned text is appended to the date for display, and _periodo, which
                 ' starts at 0, is what periodo takes when a payment value is present.
@@ -94,7 +94,7 @@ Partial Public Class Listados_Estadisticas
 
         ' Same range, brand and store rules as the first pass, but built from a different query.
         consultaOleDb = StringTable.GetString(68630) & Format(_fromDate, DateFormat) & StringTable.GetString(11153) & Format(_toDate, DateFormat) & " 23:59:00# "
-        If Caption.Contains("TPV") Or Caption.Contains("PISCINA") Or Caption.Contains("TPV_BAR") Then
+        If _programType.Contains("TPV") Or _programType.Contains("PISCINA") Or _programType.Contains("TPV_BAR") Then
             consultaOleDb = StringTable.GetString(69752) & Format(_fromDate, DateFormat) & StringTable.GetString(11153) & Format(_toDate, DateFormat) & " 23:59:00# "
         End If
 
@@ -128,7 +128,7 @@ Partial Public Class Listados_Estadisticas
             row("tickets") = drControlOleDb("Tickets")
             row("concatenaIdTPVTicketPago") = drControlOleDb("Tickets")
             'Importes de Tickets de Entrada
-            If Caption.Contains("TPV") Or Caption.Contains("PISCINA") Or Caption.Contains("TPV_BAR") Then
+            If _programType.Contains("TPV") Or _programType.Contains("PISCINA") Or _programType.Contains("TPV_BAR") Then
                 Dim _periodo As Double = 0
                 Dim pagoSaldado As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(drControlOleDb("Tickets")), CStr(IIf(IsDBNull(drControlOleDb("pago")), "", drControlOleDb("pago"))), _periodo)
                 row("fecha") = drControlOleDb("Fecha") & " - " & pagoSaldado
@@ -148,10 +148,10 @@ Partial Public Class Listados_Estadisticas
         ' together through the generated insert command.
         adp.Update(tabla)
 
-        WriteConnection.GrabacionBD(StringTable.GetString(46424) & Replace(UserName, "'", "''") & StringTable.GetString(46483) & Replace(espacio, "'", "''") & "';")
+        WriteConnection.GrabacionBD(StringTable.GetString(46424) & Replace(_clientName, "'", "''") & StringTable.GetString(46483) & Replace(espacio, "'", "''") & "';")
 
-        If IsSilent Then
-            ' Runs only in silent mode, and removes the listing rows whose Familia matches the
+        If _migration Then
+            ' Runs only in migration mode, and removes the listing rows whose Familia matches the
             ' selected store text.
             WriteConnection.GrabacionBD(" DELETE FROM TC_Listados_Ventas WHERE Familia LIKE '" & Replace(_storeSelection, "'", "''") & "';")
         End If

@@ -2,11 +2,11 @@ Imports App.Queries
 Imports Microsoft.VisualBasic.CompilerServices
 
 Partial Public Class Listados_Estadisticas
-    Private Sub GenerateStatisticsListings()
+    Private Sub ListadoBeneficiosXSeccion()
         WriteConnection.GrabacionBD(StringTable.GetString(27647))
         Dim dr As DataTableReader
         Dim dt As New DataTable
-        Dim da As New OleDb.OleDbDataAdapter(StringTable.GetString(10298), _accessConnection)
+        Dim da As New OleDb.OleDbDataAdapter(StringTable.GetString(10298), _reportsConnection)
         Dim dcb As New OleDb.OleDbCommandBuilder(da)
         da.InsertCommand = dcb.GetInsertCommand(IntConstants.GetInt(9904) <> 0)
         da.Fill(dt)
@@ -19,7 +19,7 @@ Partial Public Class Listados_Estadisticas
         cadena1(IntConstants.GetInt(9924)) = Format(_toDate, DateFormat)
         cadena1(IntConstants.GetInt(9928)) = StringTable.GetString(18701)
         sql = String.Concat(cadena1)
-        If Caption.Contains(StringTable.GetString(29161)) Or Caption.Contains(StringTable.GetString(29182)) Then
+        If _programType.Contains(StringTable.GetString(29161)) Or _programType.Contains(StringTable.GetString(29182)) Then
             Dim cadena2 As String() = StringArrayFactory.Create(IntConstants.GetInt(9932))
             cadena2(IntConstants.GetInt(9936)) = StringTable.GetString(39364)
             cadena2(IntConstants.GetInt(9940)) = Format(_fromDate, DateFormat)
@@ -28,7 +28,7 @@ Partial Public Class Listados_Estadisticas
             cadena2(IntConstants.GetInt(9952)) = StringTable.GetString(18701)
             sql = String.Concat(cadena2)
         End If
-        If _configLong2 > IntConstants.GetInt(9956) Then sql = sql & StringTable.GetString(40712) & CStr(_configLong2)
+        If _sectionId > IntConstants.GetInt(9956) Then sql = sql & StringTable.GetString(40712) & CStr(_sectionId)
         If (CLng(Operators.CompareString(_storeSelection, "", IntConstants.GetInt(9960) <> 0)) And &HFFFFFFFFL) > (CLng(IntConstants.GetInt(9964)) And &HFFFFFFFFL) Then
             Dim cadena3 As String() = StringArrayFactory.Create(IntConstants.GetInt(9968))
             cadena3(IntConstants.GetInt(9972)) = sql
@@ -62,7 +62,7 @@ Partial Public Class Listados_Estadisticas
             dw(StringTable.GetString(17186)) = dr(StringTable.GetString(41024))
             dw(StringTable.GetString(17120)) = dr(StringTable.GetString(41047))
             dw(StringTable.GetString(17156)) = dr(StringTable.GetString(41047))
-            If Caption.Contains(StringTable.GetString(29161)) Or Caption.Contains(StringTable.GetString(29182)) Then
+            If _programType.Contains(StringTable.GetString(29161)) Or _programType.Contains(StringTable.GetString(29182)) Then
                 Dim importe As Double = IntConstants.GetDouble(10032)
                 Dim nombre As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dr(StringTable.GetString(41047))), CStr(IIf(IsDBNull(dr(StringTable.GetString(30339))), "", dr(StringTable.GetString(30339)))), importe)
                 dw(StringTable.GetString(30186)) = dr(StringTable.GetString(40933)) & StringTable.GetString(15606) & nombre
@@ -81,7 +81,7 @@ Partial Public Class Listados_Estadisticas
         cadena4(IntConstants.GetInt(10068)) = Format(_toDate, DateFormat)
         cadena4(IntConstants.GetInt(10072)) = StringTable.GetString(18701)
         sql = String.Concat(cadena4)
-        If Caption.Contains(StringTable.GetString(29161)) Or Caption.Contains(StringTable.GetString(29182)) Then
+        If _programType.Contains(StringTable.GetString(29161)) Or _programType.Contains(StringTable.GetString(29182)) Then
             Dim cadena5 As String() = StringArrayFactory.Create(IntConstants.GetInt(10076))
             cadena5(IntConstants.GetInt(10080)) = StringTable.GetString(42362)
             cadena5(IntConstants.GetInt(10084)) = Format(_fromDate, DateFormat)
@@ -90,7 +90,7 @@ Partial Public Class Listados_Estadisticas
             cadena5(IntConstants.GetInt(10096)) = StringTable.GetString(18701)
             sql = String.Concat(cadena5)
         End If
-        If _configLong2 > IntConstants.GetInt(10100) Then sql = sql & StringTable.GetString(40712) & CStr(_configLong2)
+        If _sectionId > IntConstants.GetInt(10100) Then sql = sql & StringTable.GetString(40712) & CStr(_sectionId)
         If (CLng(Operators.CompareString(_storeSelection, "", IntConstants.GetInt(10104) <> 0)) And &HFFFFFFFFL) > (CLng(IntConstants.GetInt(10108)) And &HFFFFFFFFL) Then
             Dim cadena6 As String() = StringArrayFactory.Create(IntConstants.GetInt(10112))
             cadena6(IntConstants.GetInt(10116)) = sql
@@ -124,7 +124,7 @@ Partial Public Class Listados_Estadisticas
             dw(StringTable.GetString(17186)) = dr(StringTable.GetString(41024))
             dw(StringTable.GetString(17120)) = dr(StringTable.GetString(41047))
             dw(StringTable.GetString(17156)) = dr(StringTable.GetString(41047))
-            If Caption.Contains(StringTable.GetString(29161)) Or Caption.Contains(StringTable.GetString(29182)) Then
+            If _programType.Contains(StringTable.GetString(29161)) Or _programType.Contains(StringTable.GetString(29182)) Then
                 Dim importe As Double = IntConstants.GetDouble(10176)
                 Dim nombre As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dr(StringTable.GetString(41047))), CStr(IIf(IsDBNull(dr(StringTable.GetString(30339))), "", dr(StringTable.GetString(30339)))), importe)
                 dw(StringTable.GetString(30186)) = dr(StringTable.GetString(40933)) & StringTable.GetString(15606) & nombre
@@ -143,7 +143,7 @@ Partial Public Class Listados_Estadisticas
         cadena7(IntConstants.GetInt(10212)) = Format(_toDate, DateFormat)
         cadena7(IntConstants.GetInt(10216)) = StringTable.GetString(18701)
         sql = String.Concat(cadena7)
-        If Caption.Contains(StringTable.GetString(29161)) Or Caption.Contains(StringTable.GetString(29182)) Then
+        If _programType.Contains(StringTable.GetString(29161)) Or _programType.Contains(StringTable.GetString(29182)) Then
             Dim cadena8 As String() = StringArrayFactory.Create(IntConstants.GetInt(10220))
             cadena8(IntConstants.GetInt(10224)) = StringTable.GetString(45051)
             cadena8(IntConstants.GetInt(10228)) = Format(_fromDate, DateFormat)
@@ -152,7 +152,7 @@ Partial Public Class Listados_Estadisticas
             cadena8(IntConstants.GetInt(10240)) = StringTable.GetString(18701)
             sql = String.Concat(cadena8)
         End If
-        If _configLong2 > IntConstants.GetInt(10244) Then sql = sql & StringTable.GetString(40712) & CStr(_configLong2)
+        If _sectionId > IntConstants.GetInt(10244) Then sql = sql & StringTable.GetString(40712) & CStr(_sectionId)
         If (CLng(Operators.CompareString(_storeSelection, "", IntConstants.GetInt(10248) <> 0)) And &HFFFFFFFFL) > (CLng(IntConstants.GetInt(10252)) And &HFFFFFFFFL) Then
             Dim cadena9 As String() = StringArrayFactory.Create(IntConstants.GetInt(10256))
             cadena9(IntConstants.GetInt(10260)) = sql
@@ -186,7 +186,7 @@ Partial Public Class Listados_Estadisticas
             dw(StringTable.GetString(17186)) = -dr(StringTable.GetString(41024))
             dw(StringTable.GetString(17120)) = dr(StringTable.GetString(41047))
             dw(StringTable.GetString(17156)) = dr(StringTable.GetString(41047))
-            If Caption.Contains(StringTable.GetString(29161)) Or Caption.Contains(StringTable.GetString(29182)) Then
+            If _programType.Contains(StringTable.GetString(29161)) Or _programType.Contains(StringTable.GetString(29182)) Then
                 If If(IsDBNull(dr(StringTable.GetString(30339))), 1, 0) = IntConstants.GetInt(10320) Then
                     Dim importe As Double = IntConstants.GetDouble(10324)
                     Dim nombre As String = DatabaseQueries.GetNameAndAmount(QueryConnection, CLng(dr(StringTable.GetString(41047))), CStr(dr(StringTable.GetString(30339))), importe)
@@ -201,12 +201,12 @@ Partial Public Class Listados_Estadisticas
         '
         Dim cadena10 As String() = StringArrayFactory.Create(IntConstants.GetInt(10340))
         cadena10(IntConstants.GetInt(10344)) = StringTable.GetString(46424)
-        cadena10(IntConstants.GetInt(10348)) = UserName
+        cadena10(IntConstants.GetInt(10348)) = _clientName
         cadena10(IntConstants.GetInt(10352)) = StringTable.GetString(46483)
         cadena10(IntConstants.GetInt(10356)) = espacio
         cadena10(IntConstants.GetInt(10360)) = StringTable.GetString(11230)
         WriteConnection.GrabacionBD(String.Concat(cadena10))
-        If IsSilent Then WriteConnection.GrabacionBD(StringTable.GetString(46508) & _storeSelection & StringTable.GetString(11230))
+        If _migration Then WriteConnection.GrabacionBD(StringTable.GetString(46508) & _storeSelection & StringTable.GetString(11230))
         Dim cadena11 As String() = StringArrayFactory.Create(IntConstants.GetInt(10364))
         cadena11(IntConstants.GetInt(10368)) = StringTable.GetString(46585)
         cadena11(IntConstants.GetInt(10372)) = _fromDate.ToShortDateString()

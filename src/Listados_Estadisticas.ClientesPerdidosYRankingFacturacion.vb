@@ -1,6 +1,6 @@
 ' Builds statistics reports for a chosen store on a background thread while the caller's thread
 ' shows a waiting form. Each public method passes this instance's connections, window settings and
-' caption to a new Listados_Estadisticas and sets the store and date fields on it. It then starts
+' program type to a new Listados_Estadisticas and sets the store and date fields on it. It then starts
 ' one of that copy's methods on a new thread and polls until the thread ends. Finally it closes
 ' frmEspera and calls ShowReportWindow.
 Imports System.Data.OleDb
@@ -14,7 +14,7 @@ Partial Public Class Listados_Estadisticas
 
     Public Sub CrearListadoClientesPerdidos(ByVal desde As Date, ByVal tiendaSel As String)
 
-        _reportWorker = New Listados_Estadisticas(_secondaryConnection, _accessConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, Caption, IsSilent)
+        _reportWorker = New Listados_Estadisticas(_dataConnection, _reportsConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _programType, _migration)
 
         ' These fields are assigned before Thread.Start, so the started method already sees the
         ' store and date when it runs.
@@ -24,7 +24,7 @@ Partial Public Class Listados_Estadisticas
         _workerThread = New Thread(AddressOf _reportWorker.CrearListadoClientesPerdidos_Thr)
         _workerThread.Start()
 
-        Dim Frm_espera As New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, IsSilent)
+        Dim Frm_espera As New frmEspera(_dataConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _migration)
         Frm_espera.Show()
         Dim hilo_vivo As Boolean = True
         ' The loop ends only once IsAlive reads false. Application.DoEvents lets the waiting form
@@ -47,7 +47,7 @@ Partial Public Class Listados_Estadisticas
     Private Sub CrearListadoClientesPerdidos_Thr()
         WriteConnection.GrabacionBD("delete from informes")
         Dim tabla As New DataTable
-        Dim adaptador As New OleDbDataAdapter("SELECT * FROM informes", _accessConnection)
+        Dim adaptador As New OleDbDataAdapter("SELECT * FROM informes", _reportsConnection)
         Dim generador As New OleDbCommandBuilder(adaptador)
         adaptador.InsertCommand = generador.GetInsertCommand(True)
         adaptador.Fill(tabla)
@@ -67,7 +67,7 @@ Partial Public Class Listados_Estadisticas
 
     Public Sub CrearListadoRankingFacturacion(ByVal desde As Date, ByVal hasta As Date, ByVal List_Completo As Boolean, ByVal tiendaSel As String, ByVal XVisitas As Boolean)
 
-        _reportWorker = New Listados_Estadisticas(_secondaryConnection, _accessConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, Caption, IsSilent)
+        _reportWorker = New Listados_Estadisticas(_dataConnection, _reportsConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _programType, _migration)
 
         _reportWorker._storeSelection = tiendaSel
         _reportWorker._fromDate = desde
@@ -77,10 +77,10 @@ Partial Public Class Listados_Estadisticas
         _reportWorker.FullList = List_Completo
 
 
-        _workerThread = New Thread(AddressOf _reportWorker.RebuildStatisticsTable)
+        _workerThread = New Thread(AddressOf _reportWorker.ListadoRankingFacturacion)
         _workerThread.Start()
 
-        Dim Frm_espera As New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, IsSilent)
+        Dim Frm_espera As New frmEspera(_dataConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _migration)
         Frm_espera.Show()
         Dim hilo_vivo As Boolean = True
         Do
@@ -92,14 +92,14 @@ Partial Public Class Listados_Estadisticas
         Loop While hilo_vivo
         If XVisitas = True Then
 
-            If DatabaseQueries.IsSpecialCode(Caption) = True Then
+            If DatabaseQueries.IsSpecialCode(_programType) = True Then
                 ShowReportWindow("Listado generado satisfactoriamente.")
             Else
                 ShowReportWindow("Listado generado satisfactoriamente.")
             End If
 
         Else
-            If DatabaseQueries.IsSpecialCode(Caption) = True Then
+            If DatabaseQueries.IsSpecialCode(_programType) = True Then
                 ShowReportWindow("Listado generado satisfactoriamente.")
             Else
                 ShowReportWindow("Listado generado satisfactoriamente.")

@@ -1,5 +1,5 @@
 ' Builds a profit listing by copying this form's connections and layout settings into a second
-' Listados_Estadisticas instance and running its FillStatisticsTable on a new thread. Meanwhile
+' Listados_Estadisticas instance and running its ListadoBeneficios on a new thread. Meanwhile
 ' the calling thread shows a waiting window and pumps messages until that thread ends, then opens
 ' the report window.
 Imports App.Queries
@@ -7,17 +7,16 @@ Imports App.Queries
 Partial Public Class Listados_Estadisticas
 
     Public Sub CrearListadoBeneficios(ByVal desde As Date, hasta As Date, ByVal proveedor As Long, ByVal tiendaSel As String)
-        _reportWorker = New Listados_Estadisticas(_secondaryConnection, _accessConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, Caption, IsSilent)
-        ' FillStatisticsTable takes no arguments, so the worker's fields must be set before the
+        _reportWorker = New Listados_Estadisticas(_dataConnection, _reportsConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _programType, _migration)
+        ' ListadoBeneficios takes no arguments, so the worker's fields must be set before the
         ' thread starts.
         _reportWorker._storeSelection = tiendaSel
         _reportWorker._fromDate = desde
         _reportWorker._toDate = hasta
-        ' The supplier id is stored in _configLong1.
-        _reportWorker._configLong1 = proveedor
-        Me._workerThread = New System.Threading.Thread(AddressOf _reportWorker.FillStatisticsTable)
+        _reportWorker._supplierId = proveedor
+        Me._workerThread = New System.Threading.Thread(AddressOf _reportWorker.ListadoBeneficios)
         Me._workerThread.Start()
-        Dim waitForm As New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, IsSilent)
+        Dim waitForm As New frmEspera(_dataConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _migration)
         waitForm.Show()
         Dim running As Boolean = IntConstants.GetInt(10388) <> 0
         ' The starting value of running is overwritten on the first pass; DoEvents keeps the UI

@@ -1,5 +1,5 @@
 ' Builds a profit-by-brand report on a worker thread, then shows it. A fresh Listados_Estadisticas
-' instance carries the dates, brand and store into RebuildStatisticsTables, while the calling
+' instance carries the dates, brand and store into ListadoBeneficiosXMarca, while the calling
 ' thread keeps a frmEspera window up and pumps messages until the worker ends.
 Imports System.Data.OleDb
 Imports Utilidades
@@ -13,15 +13,15 @@ Partial Public Class Listados_Estadisticas
 
         ' The dates, brand and store go into the new instance's fields because the thread is
         ' started with no argument.
-        _reportWorker = New Listados_Estadisticas(_secondaryConnection, _accessConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, Caption, IsSilent)
+        _reportWorker = New Listados_Estadisticas(_dataConnection, _reportsConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _programType, _migration)
         _reportWorker._storeSelection = tiendaSel
         _reportWorker._fromDate = desde
         _reportWorker._toDate = hasta
         _reportWorker._brandId = marca
 
-        _workerThread = New Threading.Thread(AddressOf _reportWorker.RebuildStatisticsTables)
+        _workerThread = New Threading.Thread(AddressOf _reportWorker.ListadoBeneficiosXMarca)
         _workerThread.Start()
-        Dim frm As New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, IsSilent)
+        Dim frm As New frmEspera(_dataConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _migration)
         frm.Show()
 
 

@@ -5,7 +5,7 @@ Partial Public Class Listados_Estadisticas
 
 
 
-    Private Sub BuildStatsReport()
+    Private Sub ListadoDescuentosRealizados()
         WriteConnection.GrabacionBD(idioma.DevuelveTexto(10253))
 
         Dim consulta As String
@@ -13,7 +13,7 @@ Partial Public Class Listados_Estadisticas
 
         If ApplyCashFilter Then
             If _fromDate > LimitDate Then
-                Dim frmListadoVentas As New Listados_Caja_Ventas_Tpv.Listados_Estadisticas(_secondaryConnection, _accessConnection, _reportTitle, Caption, IsSilent, _fromDate, _toDate, FullList, _storeSelection, 1)
+                Dim frmListadoVentas As New Listados_Caja_Ventas_Tpv.Listados_Estadisticas(_dataConnection, _reportsConnection, _language, _programType, _migration, _fromDate, _toDate, FullList, _storeSelection, 1)
                 If frmListadoVentas.continuar = True Then
                     frmListadoVentas.CrearListadoDescuentosRealizados()
 
@@ -22,7 +22,7 @@ Partial Public Class Listados_Estadisticas
         End If
 
         Dim dtaOpersDescuento As DataTable = New DataTable()
-        Dim adpOpersDescuento As New OleDbDataAdapter(idioma.DevuelveTexto(10298), _accessConnection)
+        Dim adpOpersDescuento As New OleDbDataAdapter(idioma.DevuelveTexto(10298), _reportsConnection)
         Dim OleDbCommandBuilder As New OleDbCommandBuilder(adpOpersDescuento)
         adpOpersDescuento.InsertCommand = OleDbCommandBuilder.GetInsertCommand(True)
         adpOpersDescuento.Fill(dtaOpersDescuento)
@@ -108,7 +108,7 @@ Partial Public Class Listados_Estadisticas
         End If
         adpOpersDescuento.Update(dtaOpersDescuento)
 
-        WriteConnection.GrabacionBD(idioma.DevuelveTexto(12221) + UserName + idioma.DevuelveTexto(12282) + espacio + idioma.DevuelveTexto(18571) + _fromDate.ToShortDateString + idioma.DevuelveTexto(18636) + _toDate.ToShortDateString + idioma.DevuelveTexto(18701))
+        WriteConnection.GrabacionBD(idioma.DevuelveTexto(12221) + _clientName + idioma.DevuelveTexto(12282) + espacio + idioma.DevuelveTexto(18571) + _fromDate.ToShortDateString + idioma.DevuelveTexto(18636) + _toDate.ToShortDateString + idioma.DevuelveTexto(18701))
 
         If _storeSelection <> "" Then
             WriteConnection.GrabacionBD(idioma.DevuelveTexto(12533) + _storeSelection + idioma.DevuelveTexto(11230))
@@ -117,13 +117,13 @@ Partial Public Class Listados_Estadisticas
 
     End Sub
     Public Sub CrearListadoGastos(ByVal desde As Date, ByVal hasta As Date, ByVal tiendaSel As String)
-        _reportWorker = New Listados_Estadisticas(_secondaryConnection, _accessConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, Caption, IsSilent)
+        _reportWorker = New Listados_Estadisticas(_dataConnection, _reportsConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _programType, _migration)
         _reportWorker._storeSelection = tiendaSel
         _reportWorker._fromDate = desde
         _reportWorker._toDate = hasta
         _workerThread = New System.Threading.Thread(AddressOf _reportWorker.ListadoGastos)
         _workerThread.Start()
-        Dim f As New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, IsSilent)
+        Dim f As New frmEspera(_dataConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _migration)
         f.Show()
         Do
             While _workerThread.IsAlive

@@ -1,9 +1,9 @@
 ' Copies the expenses of a date range into the local gastos table and logs the range used, and
 ' builds an hourly occupancy report on a worker thread. ListadoGastos first runs the optional
 ' cash-register expense listing. It then reads matching Gastos rows through QueryConnection and
-' inserts them through an adapter on _accessConnection. Finally it records the range in a table
-' named by UserName. CrearListadoOcupacionXHoras copies its arguments into a second instance, runs
-' that instance's RebuildStatistics on a thread, keeps the UI pumping while a waiting window
+' inserts them through an adapter on _reportsConnection. Finally it records the range in a table
+' named by _clientName. CrearListadoOcupacionXHoras copies its arguments into a second instance, runs
+' that instance's ListadoOcupacionXHoras on a thread, keeps the UI pumping while a waiting window
 ' shows, and then calls ShowReportWindow.
 Imports Utilidades
 Partial Public Class Listados_Estadisticas
@@ -13,7 +13,7 @@ Partial Public Class Listados_Estadisticas
         If ApplyCashFilter AndAlso _fromDate <= LimitDate Then
             ' Reached only when ApplyCashFilter is set and _fromDate is on or before LimitDate.
             ' CrearListadoGastos runs only if the helper reports continuar.
-            Dim clGastos = New Listados_Caja_Ventas_Tpv.Listados_Estadisticas(_secondaryConnection, _accessConnection, _reportTitle, Caption, IsSilent, _fromDate, _toDate, FullList, _storeSelection, True)
+            Dim clGastos = New Listados_Caja_Ventas_Tpv.Listados_Estadisticas(_dataConnection, _reportsConnection, _language, _programType, _migration, _fromDate, _toDate, FullList, _storeSelection, True)
             If clGastos.continuar Then
                 clGastos.CrearListadoGastos()
             End If
@@ -22,7 +22,7 @@ Partial Public Class Listados_Estadisticas
         Dim dtgtos_sqlite As New DataTable()
         ' Selects every gastos row so the table gets its schema. GetInsertCommand(True) names the
         ' insert parameters after the columns.
-        Dim dafila_sqlite As New OleDb.OleDbDataAdapter("SELECT gtos.* FROM gastos as gtos", _accessConnection)
+        Dim dafila_sqlite As New OleDb.OleDbDataAdapter("SELECT gtos.* FROM gastos as gtos", _reportsConnection)
         Dim bldfila_sqlite As New OleDb.OleDbCommandBuilder(dafila_sqlite)
         dafila_sqlite.InsertCommand = bldfila_sqlite.GetInsertCommand(True)
         dafila_sqlite.Fill(dtgtos_sqlite)
@@ -57,19 +57,19 @@ Partial Public Class Listados_Estadisticas
         ' inserts.
         dafila_sqlite.Update(dtgtos_sqlite)
         With WriteConnection
-            ' UserName is concatenated unquoted as the table name. The dates use the current
+            ' _clientName is concatenated unquoted as the table name. The dates use the current
             ' culture's short date format.
-            .GrabacionBD("insert into " & UserName & " (espacio,FechaInicio,Fechafin) values('" & Replace(espacio, "'", "''") & "','" & _fromDate.ToShortDateString & "','" & _toDate.ToShortDateString & "')")
+            .GrabacionBD("insert into " & _clientName & " (espacio,FechaInicio,Fechafin) values('" & Replace(espacio, "'", "''") & "','" & _fromDate.ToShortDateString & "','" & _toDate.ToShortDateString & "')")
         End With
-        If IsSilent Then
-            ' Has no WHERE clause, so in silent mode every albaranclientes row gets the store
+        If _migration Then
+            ' Has no WHERE clause, so in migration mode every albaranclientes row gets the store
             ' selection.
             WriteConnection.GrabacionBD("update albaranclientes set actualizadebase='" & Replace(_storeSelection, "'", "''") & "'")
         End If
     End Sub
 #Region "LISTADO OCUPACION POR HORAS EN TRABAJOS"
     Public Sub CrearListadoOcupacionXHoras(ByVal desde As Date, ByVal hasta As Date, ByVal List_Completo As Boolean, ByVal tiendaSel As String, Optional ByVal _CodEmpleado As Long = -1, Optional _NomEmp As String = "")
-        _reportWorker = New Listados_Estadisticas(_secondaryConnection, _accessConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, Caption, IsSilent)
+        _reportWorker = New Listados_Estadisticas(_dataConnection, _reportsConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _programType, _migration)
         _reportWorker._storeSelection = tiendaSel
         _reportWorker._fromDate = desde
         _reportWorker._toDate = hasta
@@ -77,11 +77,11 @@ Partial Public Class Listados_Estadisticas
         _reportWorker.EmployeeCode = _CodEmpleado
         _reportWorker.EmployeeName = _NomEmp
         'Instanciamos el hilo que se ejecutara en segundo plano   
-        _workerThread = New System.Threading.Thread(AddressOf _reportWorker.RebuildStatistics)
+        _workerThread = New System.Threading.Thread(AddressOf _reportWorker.ListadoOcupacionXHoras)
         'Lanzamos el proceso
         _workerThread.Start()
         'Creamos la pantalla de Espera hasta que termine el hilo
-        Dim espera As New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, IsSilent)
+        Dim espera As New frmEspera(_dataConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _migration)
         ' Shown only after the thread has started, so the wait covers the whole rebuild.
         espera.Show()
         'Vamos a esperar a que el hilo acabe, entre tanto cada 100 ms

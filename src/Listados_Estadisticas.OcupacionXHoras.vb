@@ -3,7 +3,7 @@ Imports App.Queries.StringTable
 
 Partial Public Class Listados_Estadisticas
 
-    Private Sub RebuildStatistics()
+    Private Sub ListadoOcupacionXHoras()
         Dim Texto_Sql_frases As String
         Dim lector As DataTableReader
         Dim inicio_dia2 As Boolean = IntConstants.GetInt32(7196) <> 0
@@ -22,13 +22,13 @@ Partial Public Class Listados_Estadisticas
 
         If ApplyCashFilter Then
             If If(Date.Compare(_fromDate, LimitDate) > IntConstants.GetInt32(7236), 1, 0) = IntConstants.GetInt32(7240) Then
-                Dim listadoCaja As New Listados_Caja_Ventas_Tpv.Listados_Estadisticas(_secondaryConnection, _accessConnection, _reportTitle, Caption, IsSilent, _fromDate, _toDate, FullList, _storeSelection, IntConstants.GetInt32(7244))
+                Dim listadoCaja As New Listados_Caja_Ventas_Tpv.Listados_Estadisticas(_dataConnection, _reportsConnection, _language, _programType, _migration, _fromDate, _toDate, FullList, _storeSelection, IntConstants.GetInt32(7244))
                 If listadoCaja.continuar Then listadoCaja.CrearListadoOcupacionXHoras()
             End If
         End If
 
         tabla = New DataTable
-        Adaptador = New OleDb.OleDbDataAdapter(mensaje_estandar(10298), _accessConnection)
+        Adaptador = New OleDb.OleDbDataAdapter(mensaje_estandar(10298), _reportsConnection)
         cb = New OleDb.OleDbCommandBuilder(Adaptador)
         Adaptador.InsertCommand = cb.GetInsertCommand(IntConstants.GetInt32(7248) <> 0)
         Adaptador.Fill(tabla)
@@ -173,7 +173,7 @@ Partial Public Class Listados_Estadisticas
             End If
         End While
 
-        If Caption.Contains(mensaje_estandar(21222)) Or Caption.Contains(mensaje_estandar(21239)) Or Caption.Contains(mensaje_estandar(21260)) Or Caption.Contains(mensaje_estandar(21267)) Or Caption.Contains(mensaje_estandar(21284)) Then
+        If _programType.Contains(mensaje_estandar(21222)) Or _programType.Contains(mensaje_estandar(21239)) Or _programType.Contains(mensaje_estandar(21260)) Or _programType.Contains(mensaje_estandar(21267)) Or _programType.Contains(mensaje_estandar(21284)) Then
 
             Texto_Sql_frases = mensaje_estandar(21301) + Format(_fromDate, DateFormat) + _
                                 mensaje_estandar(11153) + _
@@ -274,12 +274,12 @@ Partial Public Class Listados_Estadisticas
             WriteConnection.Update_BD_Local(mensaje_estandar(22192), mensaje_estandar(22299) + CStr(tpv_tarjeta) + mensaje_estandar(22250), "", IntConstants.GetInt32(7904) <> 0, mensaje_estandar(22276), IntConstants.GetInt32(7908) <> 0, "", "", "", CLng(IntConstants.GetInt32(7912)))
         End If
 
-        _text2 = mensaje_estandar(22340)
+        _employeeText = mensaje_estandar(22340)
 
-        If EmployeeName.Length > IntConstants.GetInt32(7916) Then _text2 = _text2 + mensaje_estandar(15606) + _
+        If EmployeeName.Length > IntConstants.GetInt32(7916) Then _employeeText = _employeeText + mensaje_estandar(15606) + _
                                                                           EmployeeName
-        WriteConnection.GrabacionBD(mensaje_estandar(12221) + UserName + mensaje_estandar(12282) + espacio + _
-                                    mensaje_estandar(22379) + _text2 + _
+        WriteConnection.GrabacionBD(mensaje_estandar(12221) + _clientName + mensaje_estandar(12282) + espacio + _
+                                    mensaje_estandar(22379) + _employeeText + _
                                     mensaje_estandar(22446) + _fromDate.ToString(mensaje_estandar(12495)) + _
                                     mensaje_estandar(22513) + _toDate.ToString(mensaje_estandar(12495)) + _
                                     mensaje_estandar(11230))

@@ -5,7 +5,7 @@
 ' pass does the same over ventasBonos and appends further rows. The adapter's Update inserts all
 ' the rows at the end.
 Partial Public Class Listados_Estadisticas
-    Private Sub RebuildStatisticsTable()
+    Private Sub ListadoRankingFacturacion()
         Dim consulta As String
         Dim reader As System.Data.DataTableReader
         Dim ticket As Integer = 0
@@ -21,7 +21,7 @@ Partial Public Class Listados_Estadisticas
         ' LimitDate and the new object's continuar flag is true.
         If ApplyCashFilter Then
             If _fromDate > LimitDate Then
-                Dim ListadoBD As New Listados_Caja_Ventas_Tpv.Listados_Estadisticas(_secondaryConnection, _accessConnection, _reportTitle, Caption, IsSilent, _fromDate, _toDate, FullList, _storeSelection, 0)
+                Dim ListadoBD As New Listados_Caja_Ventas_Tpv.Listados_Estadisticas(_dataConnection, _reportsConnection, _language, _programType, _migration, _fromDate, _toDate, FullList, _storeSelection, 0)
                 If ListadoBD.continuar Then
                     ListadoBD.CrearListadoRankingFacturacion()
                 End If
@@ -30,7 +30,7 @@ Partial Public Class Listados_Estadisticas
         dt = New DataTable
         ' Fill is called here only to give dt the @Ventas schema. The command builder's insert
         ' command, which uses column names for its parameters, is what Update relies on later.
-        dataAdapter = New OleDb.OleDbDataAdapter("select * from @Ventas order by nombre", _accessConnection)
+        dataAdapter = New OleDb.OleDbDataAdapter("select * from @Ventas order by nombre", _reportsConnection)
         commandBuilder = New OleDb.OleDbCommandBuilder(dataAdapter)
         dataAdapter.InsertCommand = commandBuilder.GetInsertCommand(True)
         dataAdapter.Fill(dt)
@@ -166,8 +166,8 @@ Partial Public Class Listados_Estadisticas
         ' command into @Ventas.
         dataAdapter.Update(dt)
 
-        ' Brackets in UserName are doubled so the table name stays inside its brackets.
-        WriteConnection.GrabacionBD("INSERT INTO [" & Replace(UserName, "]", "]]") & "] (Concepto) values('" & Replace(espacio, "'", "''") & "')")
+        ' Brackets in _clientName are doubled so the table name stays inside its brackets.
+        WriteConnection.GrabacionBD("INSERT INTO [" & Replace(_clientName, "]", "]]") & "] (Concepto) values('" & Replace(espacio, "'", "''") & "')")
         ' ToShortDateString formats the period with the current culture's short date pattern.
         WriteConnection.GrabacionBD("INSERT INTO ListadoParametros (Concepto,Cantidad) values('Periodo','Entre " & _fromDate.ToShortDateString & " y " & _toDate.ToShortDateString & "')")
         ' The store filter is recorded as a parameter only when a store is selected.

@@ -5,7 +5,7 @@
 Partial Public Class Listados_Estadisticas
 
     Public Sub CrearListadoVentasXSecciones(desde As Date, hasta As Date, List_Completo As Boolean, tiendaSel As String)
-        _reportWorker = New Listados_Estadisticas(_secondaryConnection, _accessConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, Caption, IsSilent)
+        _reportWorker = New Listados_Estadisticas(_dataConnection, _reportsConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _programType, _migration)
         With _reportWorker
             ._storeSelection = tiendaSel
             ._fromDate = desde
@@ -17,7 +17,7 @@ Partial Public Class Listados_Estadisticas
             _workerThread = New System.Threading.Thread(AddressOf .GenerarListadoVentasPorSecciones)
             _workerThread.Start()
 
-            Dim VentanaEspera As New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, IsSilent)
+            Dim VentanaEspera As New frmEspera(_dataConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _migration)
             VentanaEspera.Show()
             Dim terminado As Boolean = vbFalse
             ' Polls IsAlive and calls DoEvents so the wait window keeps repainting; the window is
@@ -38,7 +38,7 @@ Partial Public Class Listados_Estadisticas
     Private Sub GenerarListadoVentasPorSecciones()
         WriteConnection.GrabacionBD("delete from informes")
         Dim tabla As New DataTable
-        Dim adaptador As New OleDb.OleDbDataAdapter("SELECT * FROM informes", _accessConnection)
+        Dim adaptador As New OleDb.OleDbDataAdapter("SELECT * FROM informes", _reportsConnection)
         Dim generador As New OleDb.OleDbCommandBuilder(adaptador)
         adaptador.InsertCommand = generador.GetInsertCommand(True)
         adaptador.Fill(tabla)
@@ -61,18 +61,17 @@ Partial Public Class Listados_Estadisticas
     End Sub
 
     Public Sub CrearListadoBeneficiosXSeccion(desde As Date, hasta As Date, seccion As Long, tiendaSel As String)
-        _reportWorker = New Listados_Estadisticas(_secondaryConnection, _accessConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, Caption, IsSilent)
+        _reportWorker = New Listados_Estadisticas(_dataConnection, _reportsConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _programType, _migration)
         With _reportWorker
             ._storeSelection = tiendaSel
             ._fromDate = desde
             ._toDate = hasta
-            ' In this listing, _configLong2 carries the section number; FullList is not assigned
-            ' here.
-            ._configLong2 = seccion
-            _workerThread = New System.Threading.Thread(AddressOf .GenerateStatisticsListings)
+            ' FullList is not assigned here.
+            ._sectionId = seccion
+            _workerThread = New System.Threading.Thread(AddressOf .ListadoBeneficiosXSeccion)
             _workerThread.Start()
 
-            Dim VentanaEspera As New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, IsSilent)
+            Dim VentanaEspera As New frmEspera(_dataConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _migration)
             VentanaEspera.Show()
             Dim terminado As Boolean = vbFalse
             Do

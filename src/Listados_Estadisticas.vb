@@ -2,7 +2,7 @@
 ' background thread while a wait window is shown. The constructor reads three name columns from
 ' Parametros and flags Jet or MSPersist connections. For the Stocks program on other providers, it
 ' also reads the latest discount-card end date. CrearListadoDescuentosRealizados copies its
-' arguments into a fresh instance of this class, runs that instance's BuildStatsReport on a new
+' arguments into a fresh instance of this class, runs that instance's ListadoDescuentosRealizados on a new
 ' thread and pumps messages until the thread ends. It then calls ShowReportWindow, which shows a
 ' modal wait form and afterwards either the chart viewer or a centred no-data window.
 Option Compare Text
@@ -11,30 +11,30 @@ Imports Utilidades
 
 Partial Public Class Listados_Estadisticas
 
-    Private UserName As String = ""
-    Private _branchCode As String = ""
-    Private _companyCode As String = ""
+    Private _clientName As String = ""
+    Private _shopName As String = ""
+    Private _warehouseName As String = ""
     Public espacio As String = ""
 
-    Private _accessConnection As OleDb.OleDbConnection
+    Private _reportsConnection As OleDb.OleDbConnection
     Private QueryConnection As Utilidades.ConexionBD
     Private WriteConnection As Utilidades.ConexionBD
-    Private Caption As String
-    Private IsSilent As Boolean
-    Private _secondaryConnection As OleDb.OleDbConnection
+    Private _programType As String
+    Private _migration As Boolean
+    Private _dataConnection As OleDb.OleDbConnection
 
     Private WindowLocation As Point
     Private _formSize As Size
     Private _colorizer As Colorear
     Private _resizer As Redimensionar
-    Private _reportTitle As String
+    Private _language As String
 
-    Private _configLong1 As Long = 0
-    Private _configLong2 As Long = 0
+    Private _supplierId As Long = 0
+    Private _sectionId As Long = 0
     Private _authorId As Long = 0
     Private EmployeeCode As Long = 0
     Private EmployeeName As String = ""
-    Private _text2 As String = ""
+    Private _employeeText As String = ""
     Private _brandId As Long = 0
     Private WorkshopId As Long = 0
     ''' <summary>
@@ -67,28 +67,28 @@ Partial Public Class Listados_Estadisticas
                    ByVal _migracion As Boolean)
         QueryConnection = New Utilidades.ConexionBD(_conexion)
         WriteConnection = New Utilidades.ConexionBD(_conexionInformes)
-        _accessConnection = _conexionInformes
-        Caption = _tipo_programa
-        IsSilent = _migracion
-        _secondaryConnection = _conexion
+        _reportsConnection = _conexionInformes
+        _programType = _tipo_programa
+        _migration = _migracion
+        _dataConnection = _conexion
 
         WindowLocation = _posicionEspera
         _formSize = _tamañoEspera
         _colorizer = _colorEspera
         _resizer = _tamEspera
-        _reportTitle = _idiomaTrad
+        _language = _idiomaTrad
 
         ' Only the first row of Parametros is used, and DBNull columns become empty strings.
         Dim rs As DataTableReader = QueryConnection.ConsultaBD_DataTableReader("SELECT NombreCliente,NombreTienda,NombreAlmacen,tipoFactura FROM Parametros")
         If rs.Read Then
-            Me.UserName = IIf(IsDBNull(rs!NombreCliente), "", rs!NombreCliente)
-            Me._branchCode = IIf(IsDBNull(rs!nombreTienda), "", rs!nombreTienda)
-            Me._companyCode = IIf(IsDBNull(rs!NombreAlmacen), "", rs!NombreAlmacen)
+            Me._clientName = IIf(IsDBNull(rs!NombreCliente), "", rs!NombreCliente)
+            Me._shopName = IIf(IsDBNull(rs!nombreTienda), "", rs!nombreTienda)
+            Me._warehouseName = IIf(IsDBNull(rs!NombreAlmacen), "", rs!NombreAlmacen)
             Me.impuestoincluido = IIf(IsDBNull(rs!tipoFactura), False, rs!tipoFactura)
         End If
         ' For example, a warehouse name "Central" and a shop name "Norte" give "Central
         ' Perteneciente a Norte".
-        Me.espacio = _companyCode & " Perteneciente a " & _branchCode
+        Me.espacio = _warehouseName & " Perteneciente a " & _shopName
 
         ' String.Contains is case-sensitive regardless of Option Compare Text, so the connection
         ' string is lowercased before the provider names are matched.
@@ -98,9 +98,9 @@ Partial Public Class Listados_Estadisticas
             Me.DateFormat = "MM/dd/yyyy"
         End If
 
-        ' Under Option Compare Text the Caption test ignores case, and a connection matched only
+        ' Under Option Compare Text the _programType test ignores case, and a connection matched only
         ' by the MSPersist test still enters this branch.
-        If Caption = "Stocks" AndAlso LCase(QueryConnection._conexion.ConnectionString).Contains("jet oledb") = False Then
+        If _programType = "Stocks" AndAlso LCase(QueryConnection._conexion.ConnectionString).Contains("jet oledb") = False Then
             rs = QueryConnection.ConsultaBD_DataTableReader("SELECT TOP 1 FechaFin FROM Tarjetas_Descuentos ORDER BY FechaFin DESC")
             If rs.Read Then
                 If IsDBNull(rs.Item("FechaFin")) Then
@@ -121,7 +121,7 @@ Partial Public Class Listados_Estadisticas
 
     Private Sub ShowReportWindow(ByVal Informe As String)
         Dim Espera As frmEspera
-        Espera = New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle)
+        Espera = New frmEspera(_dataConnection, WindowLocation, _formSize, _colorizer, _resizer, _language)
         ' ShowDialog blocks until the wait form closes, so the row check below runs only
         ' afterwards.
         Espera.ShowDialog()
@@ -149,16 +149,16 @@ Partial Public Class Listados_Estadisticas
     Public Sub CrearListadoDescuentosRealizados(ByVal desde As Date, ByVal hasta As Date, ByVal List_Completo As Boolean, ByVal tiendaSel As String)
         ' Building the worker through the constructor runs the Parametros and provider queries
         ' again for that instance.
-        _reportWorker = New Listados_Estadisticas(_secondaryConnection, _accessConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, Caption, IsSilent)
+        _reportWorker = New Listados_Estadisticas(_dataConnection, _reportsConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _programType, _migration)
         ' The worker's fields are set before Start, so they are already in place when the thread
         ' begins.
         _reportWorker._storeSelection = tiendaSel
         _reportWorker._fromDate = desde
         _reportWorker._toDate = hasta
         _reportWorker.FullList = List_Completo
-        _workerThread = New Threading.Thread(AddressOf _reportWorker.BuildStatsReport)
+        _workerThread = New Threading.Thread(AddressOf _reportWorker.ListadoDescuentosRealizados)
         _workerThread.Start()
-        Dim EsperaEstado As New frmEspera(_secondaryConnection, WindowLocation, _formSize, _colorizer, _resizer, _reportTitle, IsSilent)
+        Dim EsperaEstado As New frmEspera(_dataConnection, WindowLocation, _formSize, _colorizer, _resizer, _language, _migration)
         EsperaEstado.Show()
         Dim Seguir As Boolean = True
         ' DoEvents keeps the UI and the wait form responsive while IsAlive is polled. Once the
