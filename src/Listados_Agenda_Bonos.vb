@@ -10,7 +10,7 @@ Public Class Listados_Agenda_Bonos
     Dim c As ConexionBD
     Dim cInfo As ConexionBD
     Dim tipo_Programa As String
-    Dim cambiaCursor As Boolean
+    Dim migracion As Boolean
     Dim cxInfo As System.Data.OleDb.OleDbConnection
     Dim _posicionEspera As Point
     Dim _tamañoEspera As Size
@@ -20,7 +20,7 @@ Public Class Listados_Agenda_Bonos
     Dim _idiomaTrad As String
 
     'Tienda 
-    Dim btn As Listados_Agenda_Bonos
+    Dim hilo As Listados_Agenda_Bonos
 
     Dim tarea As System.Threading.Thread
     'Paramatros
@@ -41,7 +41,7 @@ Public Class Listados_Agenda_Bonos
 
         cxInfo = _conexionInformes
         tipo_Programa = _tipo_programa
-        cambiaCursor = _migracion
+        migracion = _migracion
         cx = _conexion
         Me._posicionEspera = _posicionEspera
         Me._tamañoEspera = _tamañoEspera
@@ -64,7 +64,7 @@ Public Class Listados_Agenda_Bonos
         End If
     End Sub
 
-    Private Sub masDatos(ByVal cr As String)
+    Private Sub LanzarGrafico(ByVal informe As String)
 
         Dim frmEspera As frmEspera
         frmEspera = New frmEspera(cx, _posicionEspera, _tamañoEspera, _colorEspera, _tamEspera, _idiomaTrad)
@@ -72,18 +72,18 @@ Public Class Listados_Agenda_Bonos
         frmEspera.ShowDialog()
 
         If DatabaseQueries.HasPositiveValue(cInfo) Then
-            Dim frmParent As frmGrafico
-            frmParent = New frmGrafico()
-            frmParent.ReportViewer1.LocalReport.ReportEmbeddedResource = cr
-            frmParent.Show()
+            Dim grafico As frmGrafico
+            grafico = New frmGrafico()
+            grafico.ReportViewer1.LocalReport.ReportEmbeddedResource = informe
+            grafico.Show()
         Else
 
-            Dim frmhija As frmNoHayDatos
-            frmhija = New frmNoHayDatos
-            frmhija.Top = _posicionEspera.Y + (_tamañoEspera.Height / IntConstants.GetDouble(6316) - frmhija.Height / IntConstants.GetDouble(6324))
-            frmhija.Left = _posicionEspera.X + (_tamañoEspera.Width / IntConstants.GetDouble(6332) - frmhija.Width / IntConstants.GetDouble(6340))
-            frmhija.BackColor = _colorEspera.ObtenercolorHijo
-            frmhija.Show()
+            Dim NoHayDatos As frmNoHayDatos
+            NoHayDatos = New frmNoHayDatos
+            NoHayDatos.Top = _posicionEspera.Y + (_tamañoEspera.Height / IntConstants.GetDouble(6316) - NoHayDatos.Height / IntConstants.GetDouble(6324))
+            NoHayDatos.Left = _posicionEspera.X + (_tamañoEspera.Width / IntConstants.GetDouble(6332) - NoHayDatos.Width / IntConstants.GetDouble(6340))
+            NoHayDatos.BackColor = _colorEspera.ObtenercolorHijo
+            NoHayDatos.Show()
 
         End If
 
@@ -92,21 +92,21 @@ Public Class Listados_Agenda_Bonos
 #Region "Citas"
 
     Public Sub CrearListadoCitas(modo As String, desde As DateTime, hasta As DateTime, ByVal tiendaSel As String)
-        btn = New Listados_Agenda_Bonos(cx, cxInfo, _posicionEspera, _tamañoEspera, _colorEspera, _tamEspera, _idiomaTrad, tipo_Programa, cambiaCursor)
+        hilo = New Listados_Agenda_Bonos(cx, cxInfo, _posicionEspera, _tamañoEspera, _colorEspera, _tamEspera, _idiomaTrad, tipo_Programa, migracion)
         Dim abierta As Boolean
 
-        btn._tiendas = tiendaSel
-        btn._desde = desde
-        btn._hasta = hasta
-        btn._tipo = modo
+        hilo._tiendas = tiendaSel
+        hilo._desde = desde
+        hilo._hasta = hasta
+        hilo._tipo = modo
 
-        tarea = New System.Threading.Thread(AddressOf btn.Citas)
+        tarea = New System.Threading.Thread(AddressOf hilo.Citas)
         'Ejecutamos el hilo 
         tarea.Start()
 
         'Llamamos al formulario de espera 
         Dim frmEspera As frmEspera
-        frmEspera = New frmEspera(cx, _posicionEspera, _tamañoEspera, _colorEspera, _tamEspera, _idiomaTrad, cambiaCursor)
+        frmEspera = New frmEspera(cx, _posicionEspera, _tamañoEspera, _colorEspera, _tamEspera, _idiomaTrad, migracion)
         frmEspera.Show()
 
         abierta = IntConstants.GetInt32(6348) <> 0
@@ -120,7 +120,7 @@ Public Class Listados_Agenda_Bonos
             End If
         Loop While abierta
 
-        masDatos(StringTable.GetString(10148))
+        LanzarGrafico(StringTable.GetString(10148))
 
 
     End Sub
@@ -140,7 +140,7 @@ Public Class Listados_Agenda_Bonos
 
         da.Fill(dt)
 
-        Dim rowCounter As Long = IntConstants.GetInt32(6360)
+        Dim idVentaAnterior As Long = IntConstants.GetInt32(6360)
         sql = StringTable.GetString(10343) & Format(_desde, _FORMATO_FECHA) & StringTable.GetString(11153) & Format(_hasta, _FORMATO_FECHA) & StringTable.GetString(11168)
 
         If _tiendas.Length > IntConstants.GetInt32(6388) Then
@@ -198,9 +198,9 @@ Public Class Listados_Agenda_Bonos
             End If
             If _tipo = IntConstants.GetDouble(6492) Then
 
-                If rd(StringTable.GetString(12191)) <> rowCounter Then
-                    rowCounter = rd(StringTable.GetString(12191))
-                    Dim TotalServicios As String = buscarServicios(c, rowCounter)
+                If rd(StringTable.GetString(12191)) <> idVentaAnterior Then
+                    idVentaAnterior = rd(StringTable.GetString(12191))
+                    Dim TotalServicios As String = buscarServicios(c, idVentaAnterior)
 
 
                     If TotalServicios.Length > IntConstants.GetInt32(6504) Then
@@ -227,7 +227,7 @@ Public Class Listados_Agenda_Bonos
         da.Update(dt)
         cInfo.GrabacionBD(StringTable.GetString(12221) & Replace(_nombreEmpresa, "'", "''") & StringTable.GetString(12282) & Replace(espacio, "'", "''") & StringTable.GetString(12349) & titulo & StringTable.GetString(12416) & Format(_desde, StringTable.GetString(12495)) & StringTable.GetString(12516) & Format(_hasta, StringTable.GetString(12495)) & StringTable.GetString(11230))
 
-        If cambiaCursor Then
+        If migracion Then
             cInfo.GrabacionBD(StringTable.GetString(12533) & _tiendas & StringTable.GetString(11230))
         End If
 
@@ -271,18 +271,18 @@ Public Class Listados_Agenda_Bonos
 #Region "Bonos"
 
     Public Sub CrearListadoBonos(Activos As Boolean, ByVal tiendaSel As String)
-        btn = New Listados_Agenda_Bonos(cx, cxInfo, _posicionEspera, _tamañoEspera, _colorEspera, _tamEspera, _idiomaTrad, tipo_Programa, cambiaCursor)
+        hilo = New Listados_Agenda_Bonos(cx, cxInfo, _posicionEspera, _tamañoEspera, _colorEspera, _tamEspera, _idiomaTrad, tipo_Programa, migracion)
 
-        btn._tiendas = tiendaSel
-        btn._activos = Activos
+        hilo._tiendas = tiendaSel
+        hilo._activos = Activos
         'Creamos el nuevo thead han 
-        tarea = New System.Threading.Thread(AddressOf btn.Bonos)
+        tarea = New System.Threading.Thread(AddressOf hilo.Bonos)
         'Ejecutamos el hilo 
         tarea.Start()
 
         'Llamamos al formulario de espera 
         Dim frmEspera As frmEspera
-        frmEspera = New frmEspera(cx, _posicionEspera, _tamañoEspera, _colorEspera, _tamEspera, _idiomaTrad, cambiaCursor)
+        frmEspera = New frmEspera(cx, _posicionEspera, _tamañoEspera, _colorEspera, _tamEspera, _idiomaTrad, migracion)
         frmEspera.Show()
 
         Dim abierta As Boolean = IntConstants.GetInt32(6580) <> 0
@@ -296,7 +296,7 @@ Public Class Listados_Agenda_Bonos
             End If
         Loop While abierta
 
-        masDatos(StringTable.GetString(13570))
+        LanzarGrafico(StringTable.GetString(13570))
 
     End Sub
 
@@ -410,7 +410,7 @@ Public Class Listados_Agenda_Bonos
 
         cInfo.GrabacionBD(StringTable.GetString(12221) & Replace(_nombreEmpresa, "'", "''") & StringTable.GetString(12282) & Replace(espacio, "'", "''") & StringTable.GetString(12349) & titulo & StringTable.GetString(12416) & Format(Date.Now.AddDays(IntConstants.GetDouble(6736)), StringTable.GetString(12495)) & StringTable.GetString(12516) & Format(Date.Now, StringTable.GetString(12495)) & StringTable.GetString(11230))
 
-        If cambiaCursor Then
+        If migracion Then
             cInfo.GrabacionBD(StringTable.GetString(12533) & _tiendas & StringTable.GetString(11230))
         End If
 

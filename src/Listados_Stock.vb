@@ -10,15 +10,15 @@ Imports System.Data.OleDb
 Imports System.Threading
 Imports App.Queries
 Public Class Listados_Stock
-    Private nIva As String = ""
+    Private divisa As String = ""
     Private dataNom As String = ""
-    Private agenda As String = ""
+    Private servidor As String = ""
     Public espacio As String = ""
 
     Private conexion_Informes As OleDbConnection
     Private conexionBD As ConexionBD
     Private conexionBD_Informes As ConexionBD
-    Private secuencia As String
+    Private tipo_programa As String
     Private migracion As Boolean
     Private conexion As OleDbConnection
     Private objetoPosicion As Point
@@ -36,12 +36,12 @@ Public Class Listados_Stock
     Private hasta As Date
     Private tipoMov As String
     ' The Jet date literal layout, month first.
-    Private Const intFormatoSQL As String = "MM/dd/yyyy"
+    Private Const formatoSQLJet As String = "MM/dd/yyyy"
     ''' <summary>
     ''' Used as the Format pattern for the date bounds in the compras query; the constructor
     ''' replaces it with the day-first "dd/MM/yyyy" for some connections.
     ''' </summary>
-    Private formatoSQL As String = intFormatoSQL
+    Private formatoSQL As String = formatoSQLJet
     Dim formato_fecha_rallada As Boolean
     Dim fecha_prueba As DateTime
     Dim continuar_ventas As Boolean
@@ -56,7 +56,7 @@ Public Class Listados_Stock
         conexionBD = New ConexionBD(_conexion)
         conexionBD_Informes = New ConexionBD(_conexionInformes)
         conexion_Informes = _conexionInformes
-        secuencia = _tipo_programa
+        tipo_programa = _tipo_programa
         migracion = _migracion
 
         'informaciones que nos pasan desde el principal, para lanzar las
@@ -77,11 +77,11 @@ Public Class Listados_Stock
         If reader.Read = True Then
 
 
-            nIva = IIf(IsDBNull(reader.Item("DIVISA")), "", reader.Item("DIVISA"))
+            divisa = IIf(IsDBNull(reader.Item("DIVISA")), "", reader.Item("DIVISA"))
             dataNom = IIf(IsDBNull(reader.Item("Nombre")), "", reader.Item("Nombre"))
-            agenda = IIf(IsDBNull(reader.Item("Servidor")), "", reader.Item("Servidor"))
+            servidor = IIf(IsDBNull(reader.Item("Servidor")), "", reader.Item("Servidor"))
         End If
-        espacio = agenda + " - " + dataNom
+        espacio = servidor + " - " + dataNom
 
         ' When the connection string names either of two particular hosts, the SQL date format is
         ' switched and the rallada flag is set.
@@ -92,12 +92,11 @@ Public Class Listados_Stock
             formatoSQL = "dd/MM/yyyy"
         End If
 
-        If secuencia = "Ventas" Then
+        If tipo_programa = "Ventas" Then
             reader = conexionBD.ConsultaBD_DataTableReader("SELECT FechaFichero FROM Configuracion_Tpv")
 
             If reader.Read = True Then
-                ' Comparing the Boolean to 0 passes only when FechaFichero is not DBNull.
-                If IsDBNull(reader.Item("FechaFichero")) = 0 Then
+                If Not IsDBNull(reader.Item("FechaFichero")) Then
 
 
                     ' The value must parse exactly as dd/MM/yyyy, or ParseExact throws; short
@@ -121,7 +120,7 @@ Public Class Listados_Stock
         ' The new instance repeats the constructor work, so it reads configura and FechaFichero
         ' again on its own.
         hilo = New Listados_Stock(conexion, conexion_Informes, objetoPosicion, objetoTamaño, _
-                                 objetoColor, objetoRedimension, idiomaTrad, secuencia, migracion)
+                                 objetoColor, objetoRedimension, idiomaTrad, tipo_programa, migracion)
 
 
         hilo.tiendaSel = tiendaSel
@@ -167,48 +166,48 @@ Public Class Listados_Stock
 
     Private Sub LanzaThread()
 
-        Dim centro As String = ""
-        Dim obrero2 As String = ""
+        Dim textoTipoMov As String = ""
+        Dim prefijoNombre2 As String = ""
         Dim grupo As String = ""
 
         ' Maps the code to the compras.tipo_mov text, the nombre2 prefix and the group stored in
         ' descripcion. An unlisted code leaves all three empty, so the query matches tipo_mov=''.
         Select Case tipoMov
             Case "1"
-                centro = "TRASPASOS ENTRE ALMACENES"
-                obrero2 = ""
+                textoTipoMov = "TRASPASOS ENTRE ALMACENES"
+                prefijoNombre2 = ""
                 grupo = "2"
             Case "0"
-                centro = "RECIBIDOS"
-                obrero2 = "Proveedor"
+                textoTipoMov = "RECIBIDOS"
+                prefijoNombre2 = "Proveedor"
                 grupo = "1"
             Case "2"
-                centro = "DEVOLUCIONES"
-                obrero2 = "Proveedor"
+                textoTipoMov = "DEVOLUCIONES"
+                prefijoNombre2 = "Proveedor"
                 grupo = "3"
             Case "9"
-                centro = "INVENTARIO FINAL"
-                obrero2 = ""
+                textoTipoMov = "INVENTARIO FINAL"
+                prefijoNombre2 = ""
                 grupo = "4"
             Case "4"
-                centro = "INVENTARIO INICIAL"
-                obrero2 = ""
+                textoTipoMov = "INVENTARIO INICIAL"
+                prefijoNombre2 = ""
                 grupo = "4"
             Case "3"
-                centro = "REGULARIZACIONES"
-                obrero2 = ""
+                textoTipoMov = "REGULARIZACIONES"
+                prefijoNombre2 = ""
                 grupo = "4"
             Case "5"
-                centro = "AJUSTES"
-                obrero2 = ""
+                textoTipoMov = "AJUSTES"
+                prefijoNombre2 = ""
                 grupo = "5"
             Case "7"
-                centro = "CONSUMOS"
-                obrero2 = ""
+                textoTipoMov = "CONSUMOS"
+                prefijoNombre2 = ""
                 grupo = "7"
             Case "8"
-                centro = "SALIDA OTROS ALMACENES"
-                obrero2 = ""
+                textoTipoMov = "SALIDA OTROS ALMACENES"
+                prefijoNombre2 = ""
                 grupo = "8"
         End Select
 
@@ -221,7 +220,7 @@ Public Class Listados_Stock
         If continuar_ventas Then
             If desde > fecha_prueba Then
 
-                Dim ventas_normales As New Listados_Caja_Ventas_Tpv.Listados_Stock(conexion, conexion_Informes, idiomaTrad, secuencia, migracion, _
+                Dim ventas_normales As New Listados_Caja_Ventas_Tpv.Listados_Stock(conexion, conexion_Informes, idiomaTrad, tipo_programa, migracion, _
                                                                          desde, hasta, tipoMov)
 
                 If ventas_normales.continuar Then
@@ -258,7 +257,7 @@ Public Class Listados_Stock
         & "0 AS [Pagado]  " _
         & "From articulo,compras,almacen,orden where " _
         & "orden.id=compras.proveedor and articulo.id=compras.idart and almacen.id=compras.almacen " _
-        & "and compras.tipo_mov='" & centro & "' And compras.fecha >=#" & Format(desde, formatoSQL) & "# And compras.fecha <=#" & Format(hasta, formatoSQL) & "# "
+        & "and compras.tipo_mov='" & textoTipoMov & "' And compras.fecha >=#" & Format(desde, formatoSQL) & "# And compras.fecha <=#" & Format(hasta, formatoSQL) & "# "
 
 
         Dim reader As DataTableReader
@@ -293,12 +292,12 @@ Public Class Listados_Stock
             linea.Item("entrada") = reader.Item("precio")
             linea.Item("fecha") = reader.Item("fecha")
 
-            linea.Item("nombre2") = obrero2
+            linea.Item("nombre2") = prefijoNombre2
 
             ' Receipts and returns show the joined orden name after "Proveedor"; others keep the
             ' fixed prefix from the Select Case.
             If tipoMov = "0" Or tipoMov = "2" Then
-                linea.Item("nombre2") = obrero2 & reader.Item("nombre")
+                linea.Item("nombre2") = prefijoNombre2 & reader.Item("nombre")
             End If
             linea.Item("descripcion") = grupo
 
@@ -329,11 +328,11 @@ Public Class Listados_Stock
         adaptador.Update(Datatable1)
 
 
-        ' Header values for the report: currency, the "agenda - name" caption and the range.
+        ' Header values for the report: currency, the "server - name" caption and the range.
         ' Single quotes are doubled so the names cannot end the SQL string.
         conexionBD_Informes.GrabacionBD("UPDATE configura SET " _
-        & "DIVISA='" & Replace(nIva, "'", "''") & "',nombre1='" & Replace(espacio, "'", "''") & "'," _
-        & "Desde=#" & Format(desde, intFormatoSQL) & "#,Hasta=#" & Format(hasta, intFormatoSQL) & "#")
+        & "DIVISA='" & Replace(divisa, "'", "''") & "',nombre1='" & Replace(espacio, "'", "''") & "'," _
+        & "Desde=#" & Format(desde, formatoSQLJet) & "#,Hasta=#" & Format(hasta, formatoSQLJet) & "#")
 
         If migracion = True Then
 
@@ -351,7 +350,7 @@ Public Class Listados_Stock
     ''' Runs on the caller after the worker thread has finished, so informes is already filled when
     ''' it is checked.
     ''' </summary>
-    Private Sub LanzarGrafico(ByVal ced As String)
+    Private Sub LanzarGrafico(ByVal informe As String)
 
         Dim espera As New frmEspera(conexion, objetoPosicion, objetoTamaño, _
                                      objetoColor, objetoRedimension, idiomaTrad)
@@ -365,7 +364,7 @@ Public Class Listados_Stock
         If DatabaseQueries.HasPositiveValue(conexionBD_Informes) Then
             Dim grafico As New frmGrafico
 
-            grafico.ReportViewer1.LocalReport.ReportEmbeddedResource = ced
+            grafico.ReportViewer1.LocalReport.ReportEmbeddedResource = informe
 
             grafico.Show()
         Else
