@@ -12,7 +12,7 @@ Partial Public Class Listados_Estadisticas
         da.Fill(dt)
         '
         Dim sql As String = ""
-        Dim cadena1 As String() = StringArrayFactory.Create(IntConstants.GetInt(9908))
+        Dim cadena1(IntConstants.GetInt(9908) - 1) As String
         cadena1(IntConstants.GetInt(9912)) = StringTable.GetString(38100)
         cadena1(IntConstants.GetInt(9916)) = Format(_fromDate, DateFormat)
         cadena1(IntConstants.GetInt(9920)) = StringTable.GetString(11153)
@@ -20,7 +20,7 @@ Partial Public Class Listados_Estadisticas
         cadena1(IntConstants.GetInt(9928)) = StringTable.GetString(18701)
         sql = String.Concat(cadena1)
         If _programType.Contains(StringTable.GetString(29161)) Or _programType.Contains(StringTable.GetString(29182)) Then
-            Dim cadena2 As String() = StringArrayFactory.Create(IntConstants.GetInt(9932))
+            Dim cadena2(IntConstants.GetInt(9932) - 1) As String
             cadena2(IntConstants.GetInt(9936)) = StringTable.GetString(39364)
             cadena2(IntConstants.GetInt(9940)) = Format(_fromDate, DateFormat)
             cadena2(IntConstants.GetInt(9944)) = StringTable.GetString(11153)
@@ -30,7 +30,7 @@ Partial Public Class Listados_Estadisticas
         End If
         If _sectionId > IntConstants.GetInt(9956) Then sql = sql & StringTable.GetString(40712) & CStr(_sectionId)
         If (CLng(Operators.CompareString(_storeSelection, "", IntConstants.GetInt(9960) <> 0)) And &HFFFFFFFFL) > (CLng(IntConstants.GetInt(9964)) And &HFFFFFFFFL) Then
-            Dim cadena3 As String() = StringArrayFactory.Create(IntConstants.GetInt(9968))
+            Dim cadena3(IntConstants.GetInt(9968) - 1) As String
             cadena3(IntConstants.GetInt(9972)) = sql
             cadena3(IntConstants.GetInt(9976)) = StringTable.GetString(19684)
             cadena3(IntConstants.GetInt(9980)) = _storeSelection
@@ -74,7 +74,7 @@ Partial Public Class Listados_Estadisticas
             dt.Rows.Add(dw)
         End While
         '
-        Dim cadena4 As String() = StringArrayFactory.Create(IntConstants.GetInt(10052))
+        Dim cadena4(IntConstants.GetInt(10052) - 1) As String
         cadena4(IntConstants.GetInt(10056)) = StringTable.GetString(41062)
         cadena4(IntConstants.GetInt(10060)) = Format(_fromDate, DateFormat)
         cadena4(IntConstants.GetInt(10064)) = StringTable.GetString(11153)
@@ -82,7 +82,7 @@ Partial Public Class Listados_Estadisticas
         cadena4(IntConstants.GetInt(10072)) = StringTable.GetString(18701)
         sql = String.Concat(cadena4)
         If _programType.Contains(StringTable.GetString(29161)) Or _programType.Contains(StringTable.GetString(29182)) Then
-            Dim cadena5 As String() = StringArrayFactory.Create(IntConstants.GetInt(10076))
+            Dim cadena5(IntConstants.GetInt(10076) - 1) As String
             cadena5(IntConstants.GetInt(10080)) = StringTable.GetString(42362)
             cadena5(IntConstants.GetInt(10084)) = Format(_fromDate, DateFormat)
             cadena5(IntConstants.GetInt(10088)) = StringTable.GetString(11153)
@@ -92,7 +92,7 @@ Partial Public Class Listados_Estadisticas
         End If
         If _sectionId > IntConstants.GetInt(10100) Then sql = sql & StringTable.GetString(40712) & CStr(_sectionId)
         If (CLng(Operators.CompareString(_storeSelection, "", IntConstants.GetInt(10104) <> 0)) And &HFFFFFFFFL) > (CLng(IntConstants.GetInt(10108)) And &HFFFFFFFFL) Then
-            Dim cadena6 As String() = StringArrayFactory.Create(IntConstants.GetInt(10112))
+            Dim cadena6(IntConstants.GetInt(10112) - 1) As String
             cadena6(IntConstants.GetInt(10116)) = sql
             cadena6(IntConstants.GetInt(10120)) = StringTable.GetString(20308)
             cadena6(IntConstants.GetInt(10124)) = _storeSelection
@@ -136,7 +136,7 @@ Partial Public Class Listados_Estadisticas
             dt.Rows.Add(dw)
         End While
         '
-        Dim cadena7 As String() = StringArrayFactory.Create(IntConstants.GetInt(10196))
+        Dim cadena7(IntConstants.GetInt(10196) - 1) As String
         cadena7(IntConstants.GetInt(10200)) = StringTable.GetString(43827)
         cadena7(IntConstants.GetInt(10204)) = Format(_fromDate, DateFormat)
         cadena7(IntConstants.GetInt(10208)) = StringTable.GetString(11153)
@@ -144,7 +144,7 @@ Partial Public Class Listados_Estadisticas
         cadena7(IntConstants.GetInt(10216)) = StringTable.GetString(18701)
         sql = String.Concat(cadena7)
         If _programType.Contains(StringTable.GetString(29161)) Or _programType.Contains(StringTable.GetString(29182)) Then
-            Dim cadena8 As String() = StringArrayFactory.Create(IntConstants.GetInt(10220))
+            Dim cadena8(IntConstants.GetInt(10220) - 1) As String
             cadena8(IntConstants.GetInt(10224)) = StringTable.GetString(45051)
             cadena8(IntConstants.GetInt(10228)) = Format(_fromDate, DateFormat)
             cadena8(IntConstants.GetInt(10232)) = StringTable.GetString(11153)
@@ -154,7 +154,7 @@ Partial Public Class Listados_Estadisticas
         End If
         If _sectionId > IntConstants.GetInt(10244) Then sql = sql & StringTable.GetString(40712) & CStr(_sectionId)
         If (CLng(Operators.CompareString(_storeSelection, "", IntConstants.GetInt(10248) <> 0)) And &HFFFFFFFFL) > (CLng(IntConstants.GetInt(10252)) And &HFFFFFFFFL) Then
-            Dim cadena9 As String() = StringArrayFactory.Create(IntConstants.GetInt(10256))
+            Dim cadena9(IntConstants.GetInt(10256) - 1) As String
             cadena9(IntConstants.GetInt(10260)) = sql
             cadena9(IntConstants.GetInt(10264)) = StringTable.GetString(20713)
             cadena9(IntConstants.GetInt(10268)) = _storeSelection
@@ -199,7 +199,7 @@ Partial Public Class Listados_Estadisticas
         End While
         da.Update(dt)
         '
-        Dim cadena10 As String() = StringArrayFactory.Create(IntConstants.GetInt(10340))
+        Dim cadena10(IntConstants.GetInt(10340) - 1) As String
         cadena10(IntConstants.GetInt(10344)) = StringTable.GetString(46424)
         cadena10(IntConstants.GetInt(10348)) = _clientName
         cadena10(IntConstants.GetInt(10352)) = StringTable.GetString(46483)
@@ -207,7 +207,7 @@ Partial Public Class Listados_Estadisticas
         cadena10(IntConstants.GetInt(10360)) = StringTable.GetString(11230)
         WriteConnection.GrabacionBD(String.Concat(cadena10))
         If _migration Then WriteConnection.GrabacionBD(StringTable.GetString(46508) & _storeSelection & StringTable.GetString(11230))
-        Dim cadena11 As String() = StringArrayFactory.Create(IntConstants.GetInt(10364))
+        Dim cadena11(IntConstants.GetInt(10364) - 1) As String
         cadena11(IntConstants.GetInt(10368)) = StringTable.GetString(46585)
         cadena11(IntConstants.GetInt(10372)) = _fromDate.ToShortDateString()
         cadena11(IntConstants.GetInt(10376)) = StringTable.GetString(46658)

@@ -57,9 +57,9 @@ Public Class frmEspera
 	Private Sub tmrEspera_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrEspera.Tick
 		' With the default maximum of 100 and a 50 ms interval, a full bar takes about five
 		' seconds.
-		If (progreso.Value = 100) Then
+		If (progreso.Value = progreso.Maximum) Then
 			If (cerrarAlFinal = True) Then
-				tmrEspera.Enabled = 0
+				tmrEspera.Enabled = False
 				Me.Close()
 			Else
 				progreso.Value = 0
@@ -72,7 +72,7 @@ Public Class frmEspera
 
 	Friend Sub StopAndClose()
 		' The timer is stopped first so that no tick runs on the closing form.
-		tmrEspera.Enabled = 0
+		tmrEspera.Enabled = False
 		Me.Close()
 	End Sub
 End Class

@@ -1,9 +1,6 @@
 ' Fills the report and sub-report tables when the window loads and shows the embedded chart
 ' report, feeding every sub-report from the same data set.
 Public Class frmGrafico
-    Private valorB As Double
-    Private valorA As Double
-
 
     Public Sub New()
         Call lanzarPrincipal()

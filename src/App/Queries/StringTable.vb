@@ -39,12 +39,6 @@ Namespace Global.App.Queries
         End Function
     End Class
 
-    Public Class StringArrayFactory
-        Public Shared Function Create(ByVal length As Integer) As String()
-            Return New String(length - 1) {}
-        End Function
-    End Class
-
 End Namespace
 
 Public Class idioma
