@@ -245,15 +245,13 @@ Public Class Listados_Agenda_Bonos
         If reader.Read Then
             Dim nombre As String = IIf(IsDBNull(reader(StringTable.GetString(13410))), String.Empty, reader(StringTable.GetString(13410)))
             If If(String.IsNullOrEmpty(nombre), 1, 0) = IntConstants.GetInt32(6564) Then
-                Dim s As String = nombre
                 Dim separadores As Char() = New Char() {ChrW(IntConstants.GetInt32(6576))}
-                Dim partes As String() = s.Split(separadores)
+                Dim partes As String() = nombre.Split(separadores)
                 Dim s2 As String = String.Join(StringTable.GetString(13431), partes)
                 sql = StringTable.GetString(13434) + s2 + StringTable.GetString(13527)
                 Dim dtServicios As DataTable = c.ConsultaBD_DataTable(sql)
 
-                Dim lista As String = StringTable.GetString(13530)
-                Dim aux As String = String.Join(lista, (From row In dtServicios Select texto = row(StringTable.GetString(15593)).ToString()))
+                Dim aux As String = String.Join(StringTable.GetString(13530), (From row In dtServicios Select texto = row(StringTable.GetString(15593)).ToString()))
 
                 nombreServicios = StringTable.GetString(13535) + aux
             End If
